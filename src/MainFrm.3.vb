@@ -1,0 +1,7 @@
+Partial Public Class MainFrm
+    Inherits System.Windows.Forms.Form
+
+#Region " Windows Form Designer generated variables "
+#End Region
+
+End Class
