@@ -22,7 +22,6 @@ Partial Public Class MainFrm
         Te_UserSettings
         Te_LoginModeSettings
     End Enum
-    Private Const MaxEvents_Const As Int32 = 100
 
     Private Structure Core_Struct
         Dim SelectedNode As TreeNode
@@ -30,6 +29,24 @@ Partial Public Class MainFrm
         Dim EventColumnWidth As Int32
         Dim MyEventLog As System.Diagnostics.EventLog
     End Structure
+
+    Private Property SelectedNode() As TreeNode
+        Get
+            Return Core.SelectedNode
+        End Get
+        Set(ByVal Value As TreeNode)
+            Core.SelectedNode = Value
+        End Set
+    End Property
+
+    Private Property OledbCmd() As OleDbCommand
+        Get
+            Return Core.OledbCmd
+        End Get
+        Set(ByVal Value As OleDbCommand)
+            Core.OledbCmd = Value
+        End Set
+    End Property
 #End Region
 
 #Region " Functions and Subs "

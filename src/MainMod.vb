@@ -125,10 +125,13 @@ Module MainMod
         ' Returns:          nothing
 
         If Core.CfgMan IsNot Nothing Then
-            ' CfgMan is disposed before the message loop is stopped.
-            Core.CfgMan.Dispose()
+            ' CfgMan is disposed before the message loop is stopped. Exit closes the main form,
+            ' whose Closing handler calls EndMain again; that call finds no CfgMan and returns.
+            Dim MyCfgMan As CfgMan = Core.CfgMan
+            Core.CfgMan = Nothing
+            MyCfgMan.Dispose()
+            Application.Exit()
         End If
-        Application.Exit()
     End Sub
 
     Public Function TrimNulls(ByVal InString As String) As String
