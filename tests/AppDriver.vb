@@ -19,6 +19,7 @@ Public Class AppDriver
     Private Shared UiThread As Thread
     Private Shared ReadOnly MainStart As New AutoResetEvent(False)
     Private Shared ReadOnly MainEnded As New AutoResetEvent(False)
+    Private Shared UiContext As SynchronizationContext
     Private Running As Boolean
 
     Public Sub New()
@@ -54,6 +55,7 @@ Public Class AppDriver
         ' Main shows the window, then fills the tree: its first node tells that the start is done.
         WaitFor(Function() MainMod.Mainfrm IsNot OldForm AndAlso MainMod.Mainfrm.IsHandleCreated AndAlso
                     UI(Function() MainMod.Mainfrm.Main_Tree.Nodes.Count > 0))
+        UiContext = UI(Function() SynchronizationContext.Current)
     End Sub
 
     Public ReadOnly Property Main() As MainFrm
@@ -119,6 +121,62 @@ Public Class AppDriver
         Return UI(Function() Main.Main_Tree.Nodes.Cast(Of TreeNode)().Select(Function(N) N.Text).ToList())
     End Function
 
+    Public Function FindNode(ByVal Text As String) As TreeNode
+        Return UI(Function() Main.Main_Tree.Nodes.Cast(Of TreeNode)().SelectMany(Function(N) {N}.Concat(N.Nodes.Cast(Of TreeNode)())).FirstOrDefault(Function(N) N.Text = Text))
+    End Function
+
+    Public Sub SelectNode(ByVal Text As String)
+        Dim Node As TreeNode = FindNode(Text)
+        UI(Sub() Main.Main_Tree.SelectedNode = Node)
+    End Sub
+
+    Public Sub WaitClosed(ByVal Dialog As Form)
+        WaitFor(Function() UI(Function() Not Dialog.Visible), 60)
+    End Sub
+
+    ''' <summary>
+    ''' System > New Area...: names the area and adds it.
+    ''' </summary>
+    Public Sub AddArea(ByVal Name As String)
+        Click(Sub() Main.AddArea_Main.PerformClick())
+        Dim Dialog As AreaFrm = WaitForm(Of AreaFrm)()
+        UI(Sub()
+               Dialog.AreaName_Text.Text = Name
+               Dialog.AreaAdd_Cmd.PerformClick()
+           End Sub)
+        WaitClosed(Dialog)
+    End Sub
+
+    ''' <summary>
+    ''' Opens DeviceFrm from a menu item and fills its first two pages, leaving it on the third.
+    ''' </summary>
+    Public Function FillDevice(ByVal Menu As MenuItem, ByVal Name As String, ByVal Address As String, ByVal Port As String,
+                               ByVal AdminName As String, ByVal AdminID As String, ByVal Password As String) As DeviceFrm
+        Click(Sub() Menu.PerformClick())
+        Dim Dialog As DeviceFrm = WaitForm(Of DeviceFrm)()
+        UI(Sub()
+               Dialog.DevName_Text.Text = Name
+               Dialog.DevIP_Text.Text = Address
+               Dialog.DevPort_Text.Text = Port
+               Dialog.DevAdd_Cmd.PerformClick()
+               Dialog.LoginMethodCombo.Text = "Key+Com"
+               Dialog.UserName.Text = AdminName
+               Dialog.UserID.Text = AdminID
+               Dialog.Password.Text = Password
+               Dialog.DevAdd_Cmd.PerformClick()
+           End Sub)
+        Return Dialog
+    End Function
+
+    ''' <summary>
+    ''' Adds a device through the DeviceFrm wizard: a standalone one, or one of the selected area.
+    ''' </summary>
+    Public Sub AddDevice(ByVal Menu As MenuItem, ByVal Name As String, ByVal Address As String, Optional ByVal Port As String = "34260")
+        Dim Dialog As DeviceFrm = FillDevice(Menu, Name, Address, Port, StandInDevice.AdminName, StandInDevice.AdminID, StandInDevice.AdminPassword)
+        UI(Sub() Dialog.DevAdd_Cmd.PerformClick())
+        WaitClosed(Dialog)
+    End Sub
+
     Public Sub Login(ByVal UserName As String, ByVal Password As String)
         Click(Sub() Main.Login_Btn.PerformClick())
         Dim Dialog As LoginFrm = WaitForm(Of LoginFrm)()
@@ -135,8 +193,16 @@ Public Class AppDriver
     Public Sub ExitProgram()
         If Not Running Then Exit Sub
         Running = False
+        ' A dialog's modal loop must have ended first, as it has when a person reaches System > Exit.
+        WaitFor(Function() UI(Function() Application.OpenForms.Count = 1 AndAlso Main.Enabled))
+        UI(Sub() Application.DoEvents())
         Click(Sub() MainMod.EndMain())
-        Assert.True(MainEnded.WaitOne(15000), "Main did not return")
+        ' A quit message that a closing dialog's loop took is sent again.
+        For Attempt As Integer = 1 To 5
+            If MainEnded.WaitOne(3000) Then Exit Sub
+            UiContext.Post(Sub(State) Application.ExitThread(), Nothing)
+        Next
+        Assert.True(False, "Main did not return")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
