@@ -328,11 +328,11 @@ Partial Public Class MainFrm
                         ' disables Download until SaveSelectedNode runs.
                         SaveEnabled = True
                         WriteEvent(SelectedArea, SelectedDevice.Name, "Upload complete.", EventTypeEnum.ETe_Success, True, "", "")
-                        ' A device under an area is saved at once, which is why the Edit menu
-                        ' labels it "Upload and Save". A device under the devices folder waits for
-                        ' an explicit Save.
-                        If Core.SelectedNode.Parent IsNot Nothing Then
-                            If Not (Core.SelectedNode.Parent.Tag = DevicesTag_Const) Then SaveSelectedNode()
+                        ' An area, and a device under an area, are saved at once, which is why the
+                        ' Edit menu labels the latter "Upload and Save". A device under the devices
+                        ' folder waits for an explicit Save.
+                        If Core.SelectedNode.Parent Is Nothing OrElse Not (Core.SelectedNode.Parent.Tag = DevicesTag_Const) Then
+                            SaveSelectedNode()
                         End If
                     End If
                 End If

@@ -50,6 +50,8 @@ Public Class AppDriver
             UiThread.Start()
         End If
         Dim OldForm As MainFrm = MainMod.Mainfrm
+        ' A new process starts with nothing unsaved.
+        MainMod.SaveEnabled = False
         MainStart.Set()
         Running = True
         ' Main shows the window, then fills the tree: its first node tells that the start is done.
@@ -132,6 +134,7 @@ Public Class AppDriver
 
     Public Sub WaitClosed(ByVal Dialog As Form)
         WaitFor(Function() UI(Function() Not Dialog.Visible), 60)
+        WaitIdle()
     End Sub
 
     ''' <summary>
@@ -177,6 +180,31 @@ Public Class AppDriver
         WaitClosed(Dialog)
     End Sub
 
+    ''' <summary>
+    ''' Waits until no dialog is open and the main window takes input again.
+    ''' </summary>
+    Public Sub WaitIdle()
+        WaitFor(Function() UI(Function() Application.OpenForms.Count = 1 AndAlso Main.Enabled), 60)
+    End Sub
+
+    ''' <summary>
+    ''' Waits for the ProgressFrm of a device action to open and close.
+    ''' </summary>
+    Public Sub WaitProgress()
+        WaitClosed(WaitForm(Of ProgressFrm)())
+    End Sub
+
+    ''' <summary>
+    ''' A double-click on a control, as Windows Forms raises it.
+    ''' </summary>
+    Public Sub DoubleClick(ByVal Target As Control)
+        Click(Sub() GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Target, {EventArgs.Empty}))
+    End Sub
+
+    Public Function Cell(ByVal List As ListView, ByVal Row As Integer, ByVal Column As Integer) As String
+        Return UI(Function() List.Items(Row).SubItems(Column).Text)
+    End Function
+
     Public Sub Login(ByVal UserName As String, ByVal Password As String)
         Click(Sub() Main.Login_Btn.PerformClick())
         Dim Dialog As LoginFrm = WaitForm(Of LoginFrm)()
@@ -194,12 +222,26 @@ Public Class AppDriver
         If Not Running Then Exit Sub
         Running = False
         ' A dialog's modal loop must have ended first, as it has when a person reaches System > Exit.
-        WaitFor(Function() UI(Function() Application.OpenForms.Count = 1 AndAlso Main.Enabled))
+        ' One left open by a failed test is reported and closed, so that the next test can start.
+        Dim Left As String = ""
+        Try
+            WaitIdle()
+        Catch ex As TimeoutException
+            For Each Dialog As Form In UI(Function() Application.OpenForms.Cast(Of Form)().Where(Function(F) F IsNot Main).ToList())
+                Dim Text As FieldInfo = Dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                Left &= Dialog.GetType().Name & If(Text Is Nothing, "", ": " & CStr(Text.GetValue(Dialog))) & "; "
+                UI(Sub() Dialog.Close())
+            Next
+            WaitIdle()
+        End Try
         UI(Sub() Application.DoEvents())
         Click(Sub() MainMod.EndMain())
         ' A quit message that a closing dialog's loop took is sent again.
         For Attempt As Integer = 1 To 5
-            If MainEnded.WaitOne(3000) Then Exit Sub
+            If MainEnded.WaitOne(3000) Then
+                Assert.Equal("", Left)
+                Exit Sub
+            End If
             UiContext.Post(Sub(State) Application.ExitThread(), Nothing)
         Next
         Assert.True(False, "Main did not return")
