@@ -176,17 +176,22 @@ Public Class DeviceJobTests
     End Sub
 
     <Fact>
-    Public Sub ChangePasswordWithOldPasswordAndAfterReset()
+    Public Sub ChangePasswordAfterAdmin1ResetAndWithOldPassword()
         Using Device As New StandInDevice("127.1.1.1"), App As New AppDriver
             LoginAndClear(App)
             App.AddDevice(App.Main.AddDev_Main, "Dev1", "127.1.1.1")
+            Download(App, All:=True, Admin1:=True)
+            Assert.Contains("-> EK 1,Key+Com," & StandInDevice.AdminName & "," & StandInDevice.AdminID & ",*,", Device.Log())
             App.UI(Sub() App.Main.Logout_Main.PerformClick())
             App.SelectNode("Dev1")
-            ChangePassword(App, StandInDevice.AdminName, StandInDevice.AdminID, "wrongold", "newpass1")
-            Assert.Contains("E1 450", App.EventTexts().Last())
-            ChangePassword(App, StandInDevice.AdminName, StandInDevice.AdminID, StandInDevice.AdminPassword, "newpass1")
+            ChangePassword(App, StandInDevice.AdminName, StandInDevice.AdminID, "anyold", "newpass1")
+            Assert.Contains("E1 407", Device.Log())
             Assert.Contains("Password Change complete. User name: " & StandInDevice.AdminName, App.EventTexts())
-            Assert.Contains("-> EJ" & StandInDevice.AdminPassword & ",newpass1,newpass1", Device.Log())
+            ChangePassword(App, StandInDevice.AdminName, StandInDevice.AdminID, "wrongold", "newpass2")
+            Assert.Contains("E1 450", App.EventTexts().Last())
+            ChangePassword(App, StandInDevice.AdminName, StandInDevice.AdminID, "newpass1", "newpass2")
+            Assert.Contains("-> EJnewpass1,newpass2,newpass2", Device.Log())
+            Assert.Equal("Password Change complete. User name: " & StandInDevice.AdminName, App.EventTexts().Last())
         End Using
     End Sub
 
