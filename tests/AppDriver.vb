@@ -216,6 +216,15 @@ Public Class AppDriver
     End Sub
 
     ''' <summary>
+    ''' System > Exit, as a person ends the program; True when Main returned.
+    ''' </summary>
+    Public Function ExitFromMenu() As Boolean
+        Running = False
+        Click(Sub() Main.Exit_Main.PerformClick())
+        Return MainEnded.WaitOne(15000)
+    End Function
+
+    ''' <summary>
     ''' Ends the program with EndMain and waits for Main to return.
     ''' </summary>
     Public Sub ExitProgram()
