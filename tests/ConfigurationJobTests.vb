@@ -1,0 +1,171 @@
+''' <summary>
+''' J3 System users, J4 Areas, J5 Devices, J7 View and edit settings, J8 Save, on the database.
+''' </summary>
+Public Class ConfigurationJobTests
+
+    Private Sub LoginAdmin(ByVal App As AppDriver)
+        App.Login("Admin", "")
+        AppDriver.WaitFor(Function() App.TreeTexts().Contains("System Users"))
+    End Sub
+
+    ''' <summary>
+    ''' New User on the System Users node; returns the message box text of a refusal, else "".
+    ''' </summary>
+    Private Function AddUser(ByVal App As AppDriver, ByVal UserName As String, ByVal Password As String) As String
+        App.SelectNode("System Users")
+        App.Click(Sub() App.Main.AddUser_Cxt.PerformClick())
+        Dim Dialog As AppUserFrm = App.WaitForm(Of AppUserFrm)()
+        App.Click(Sub()
+                      Dialog.Username_Text.Text = UserName
+                      Dialog.Password_Text.Text = Password
+                      Dialog.OK_Cmd.PerformClick()
+                  End Sub)
+        AppDriver.WaitFor(Function() App.UI(Function() Not Dialog.Visible OrElse Application.OpenForms.Count > 2))
+        If App.UI(Function() Not Dialog.Visible) Then
+            App.WaitIdle()
+            Return ""
+        End If
+        Dim Refusal As String = App.TakeMessageBox()
+        App.UI(Sub() Dialog.Cancel_Cmd.PerformClick())
+        App.WaitClosed(Dialog)
+        Return Refusal
+    End Function
+
+    Private Function UserNames(ByVal App As AppDriver) As List(Of String)
+        Return App.UI(Function() App.Main.AppUser_List.Items.Cast(Of ListViewItem)().Select(Function(I) I.Text).ToList())
+    End Function
+
+    <Fact>
+    Public Sub SystemUsersAreAddedRefusedAndRemoved()
+        Using App As New AppDriver
+            LoginAdmin(App)
+            Assert.Equal("", AddUser(App, "alice", "alicepw"))
+            Assert.Equal("", AddUser(App, "bob", "bobpw1"))
+            Assert.Equal({"Admin", "alice", "bob"}, UserNames(App))
+            Assert.Equal("Please enter a user name.", AddUser(App, "", "pw"))
+            Assert.Equal("Please enter a password.", AddUser(App, "carol", ""))
+            Assert.Equal("The user 'ALICE' already exists.", AddUser(App, "ALICE", "pw"))
+            ' The logged-in user cannot be removed; another can.
+            App.UI(Sub() App.Main.AppUser_List.Items(0).Selected = True)
+            App.Click(Sub() App.Main.RemUser_Cxt.PerformClick())
+            Assert.Equal("Are you sure you want to remove this User?", App.TakeMessageBox())
+            Assert.Equal("Cannot remove logged-in user.", App.TakeMessageBox())
+            App.UI(Sub()
+                       App.Main.AppUser_List.SelectedItems.Clear()
+                       App.Main.AppUser_List.Items(2).Selected = True
+                   End Sub)
+            App.Click(Sub() App.Main.RemUser_Cxt.PerformClick())
+            App.TakeMessageBox()
+            App.WaitIdle()
+            Assert.Equal({"Admin", "alice"}, UserNames(App))
+            ' The new user logs in.
+            App.UI(Sub() App.Main.Logout_Main.PerformClick())
+            App.Login("alice", "alicepw")
+            AppDriver.WaitFor(Function() App.TreeTexts().Contains("System Users"))
+            Assert.Equal("alice", App.UI(Function() MainMod.CfgMgr.CurrentUser.UserName))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AreaIsAddedRenamedAndRemovedWithItsDevices()
+        Using App As New AppDriver
+            LoginAdmin(App)
+            App.AddArea("North")
+            App.AddArea("South")
+            App.AddDevice(App.Main.AddDevArea_Main, "SouthDev", "127.1.1.1")
+            ' A blank name is refused.
+            App.SelectNode("North")
+            App.Click(Sub() App.Main.EditArea_Cxt.PerformClick())
+            Dim Dialog As AreaFrm = App.WaitForm(Of AreaFrm)()
+            App.Click(Sub()
+                          Dialog.AreaName_Text.Text = " "
+                          Dialog.AreaAdd_Cmd.PerformClick()
+                      End Sub)
+            Assert.Equal("Please enter a name.", App.TakeMessageBox())
+            App.UI(Sub()
+                       Dialog.AreaName_Text.Text = "North Hall"
+                       Dialog.AreaAdd_Cmd.PerformClick()
+                   End Sub)
+            App.WaitClosed(Dialog)
+            App.SelectNode("South")
+            App.Click(Sub() App.Main.RemArea_Cxt.PerformClick())
+            App.TakeMessageBox()
+            App.WaitIdle()
+            App.ExitProgram()
+            App.Start()
+            Assert.Equal({"Standalone Devices", "North Hall"}, App.TreeTexts())
+            Using Conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & AppDriver.DbPath),
+                  Cmd As New Mono.Data.Sqlite.SqliteCommand("SELECT (SELECT COUNT(*) FROM Device) + (SELECT COUNT(*) FROM [User] WHERE Area_ID IS NOT NULL) + (SELECT COUNT(*) FROM LoginMode) + (SELECT COUNT(*) FROM BatchSetting)", Conn)
+                Conn.Open()
+                ' Only North Hall's master settings stay: 3 admins, 90 users, 30 login modes, 1 batch.
+                Assert.Equal(124L, CLng(Cmd.ExecuteScalar()))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeviceFieldChecksRefuseBadInput()
+        Using App As New AppDriver
+            LoginAdmin(App)
+            App.Click(Sub() App.Main.AddDev_Main.PerformClick())
+            Dim Dialog As DeviceFrm = App.WaitForm(Of DeviceFrm)()
+            App.Click(Sub()
+                          Dialog.DevName_Text.Text = ""
+                          Dialog.DevIP_Text.Text = "127.1.1.1"
+                          Dialog.DevAdd_Cmd.PerformClick()
+                      End Sub)
+            Assert.Equal("Please enter a name.", App.TakeMessageBox())
+            App.Click(Sub()
+                          Dialog.DevName_Text.Text = "D"
+                          Dialog.DevIP_Text.Text = "1.2.3"
+                          Dialog.DevAdd_Cmd.PerformClick()
+                      End Sub)
+            Assert.Equal("IP address must be in this format: xxx.xxx.xxx.xxx", App.TakeMessageBox())
+            App.Click(Sub()
+                          Dialog.DevIP_Text.Text = "127.1.1.1"
+                          Dialog.DevPort_Text.Text = "abc"
+                          Dialog.DevAdd_Cmd.PerformClick()
+                      End Sub)
+            Assert.NotEqual("", App.TakeMessageBox())
+            App.Click(Sub()
+                          Dialog.DevPort_Text.Text = "34260"
+                          Dialog.DevAdd_Cmd.PerformClick()
+                          Dialog.LoginMethodCombo.Text = "Key+Com"
+                          Dialog.UserName.Text = "admin1"
+                          Dialog.Password.Text = "short"
+                          Dialog.DevAdd_Cmd.PerformClick()
+                      End Sub)
+            Assert.Equal("Password must be at least 6 characters long.", App.TakeMessageBox())
+            App.UI(Sub() Dialog.DevClose_Cmd.PerformClick())
+            App.WaitClosed(Dialog)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AreaDeviceSettingsAreReadOnlyAndSaveMarksDifferences()
+        Using App As New AppDriver
+            LoginAdmin(App)
+            App.AddArea("Area1")
+            App.AddDevice(App.Main.AddDevArea_Main, "AreaDev1", "127.1.1.1")
+            App.SelectNode("Area1")
+            App.UI(Sub() App.Main.cb_AutoLogout.SelectedIndex = App.Main.cb_AutoLogout.FindStringExact("10min"))
+            Assert.Equal("Pending", App.UI(Function() App.Main.txt_Pending.Text))
+            App.UI(Sub() App.Main.Save_Main.PerformClick())
+            Assert.Equal(Drawing.Color.Red, App.UI(Function() App.FindNode("AreaDev1").ForeColor))
+            App.SelectNode("AreaDev1")
+            App.UI(Sub()
+                       App.Main.Main_Tab.SelectedTab = App.Main.User_Tab
+                       App.Main.User_List.Items(0).Selected = True
+                   End Sub)
+            App.DoubleClick(App.Main.User_List)
+            Assert.StartsWith("This Device is part of an Area and cannot be edited.", App.TakeMessageBox())
+            App.ExitProgram()
+            App.Start()
+            App.Login("Admin", "")
+            App.SelectNode("Area1")
+            Assert.Equal("10min", App.UI(Function() App.Main.cb_AutoLogout.Text))
+            Assert.Equal(Drawing.Color.Red, App.UI(Function() App.FindNode("AreaDev1").ForeColor))
+        End Using
+    End Sub
+
+End Class
