@@ -109,35 +109,76 @@ Public Class ConfigurationJobTests
             LoginAdmin(App)
             App.Click(Sub() App.Main.AddDev_Main.PerformClick())
             Dim Dialog As DeviceFrm = App.WaitForm(Of DeviceFrm)()
-            App.Click(Sub()
-                          Dialog.DevName_Text.Text = ""
-                          Dialog.DevIP_Text.Text = "127.1.1.1"
-                          Dialog.DevAdd_Cmd.PerformClick()
-                      End Sub)
-            Assert.Equal("Please enter a name.", App.TakeMessageBox())
-            App.Click(Sub()
-                          Dialog.DevName_Text.Text = "D"
-                          Dialog.DevIP_Text.Text = "1.2.3"
-                          Dialog.DevAdd_Cmd.PerformClick()
-                      End Sub)
-            Assert.Equal("IP address must be in this format: xxx.xxx.xxx.xxx", App.TakeMessageBox())
-            App.Click(Sub()
-                          Dialog.DevIP_Text.Text = "127.1.1.1"
-                          Dialog.DevPort_Text.Text = "abc"
-                          Dialog.DevAdd_Cmd.PerformClick()
-                      End Sub)
-            Assert.NotEqual("", App.TakeMessageBox())
-            App.Click(Sub()
-                          Dialog.DevPort_Text.Text = "34260"
-                          Dialog.DevAdd_Cmd.PerformClick()
-                          Dialog.LoginMethodCombo.Text = "Key+Com"
-                          Dialog.UserName.Text = "admin1"
-                          Dialog.Password.Text = "short"
-                          Dialog.DevAdd_Cmd.PerformClick()
-                      End Sub)
-            Assert.Equal("Password must be at least 6 characters long.", App.TakeMessageBox())
+            ' First page: name, IP address, port.
+            For Each Entry As String() In {
+                    New String() {"", "127.1.1.1", "34260", "Please enter a name."},
+                    New String() {"D", "1.2.3", "34260", "IP address must be in this format: xxx.xxx.xxx.xxx"},
+                    New String() {"D", "300.1.1.1", "34260", "IP address numbers must be less then 256"},
+                    New String() {"D", "127.0.1.1", "34260", "IP address numbers must be greater than 1."},
+                    New String() {"D", "127.1.1.1", "", "Please enter a port."},
+                    New String() {"D", "127.1.1.1", "port", "Port must be numeric."}}
+                App.Click(Sub()
+                              Dialog.DevName_Text.Text = Entry(0)
+                              Dialog.DevIP_Text.Text = Entry(1)
+                              Dialog.DevPort_Text.Text = Entry(2)
+                              Dialog.DevAdd_Cmd.PerformClick()
+                          End Sub)
+                Assert.Equal(Entry(3), App.TakeMessageBox())
+            Next
+            App.UI(Sub()
+                       Dialog.DevPort_Text.Text = "34260"
+                       Dialog.DevAdd_Cmd.PerformClick()
+                   End Sub)
+            ' Second page: admin 1 (its login method list offers Key+Com alone).
+            For Each Entry As String() In {
+                    New String() {"Key+Com", "", "secret1", "Please enter a user name."},
+                    New String() {"Key+Com", "admin1", "short", "Password must be at least 6 characters long."}}
+                App.Click(Sub()
+                              Dialog.LoginMethodCombo.Text = Entry(0)
+                              Dialog.UserName.Text = Entry(1)
+                              Dialog.Password.Text = Entry(2)
+                              Dialog.DevAdd_Cmd.PerformClick()
+                          End Sub)
+                Assert.Equal(Entry(3), App.TakeMessageBox())
+            Next
             App.UI(Sub() Dialog.DevClose_Cmd.PerformClick())
             App.WaitClosed(Dialog)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeviceIsEditedKeptAndRemoved()
+        Using App As New AppDriver
+            LoginAdmin(App)
+            App.AddDevice(App.Main.AddDev_Main, "Dev1", "127.1.1.1")
+            App.AddDevice(App.Main.AddDev_Main, "Dev2", "127.1.1.2")
+            App.SelectNode("Dev1")
+            App.DoubleClick(App.Main.Main_Tree)
+            Dim Dialog As DeviceFrm = App.WaitForm(Of DeviceFrm)()
+            Assert.Equal("127.1.1.1", App.UI(Function() Dialog.DevIP_Text.Text))
+            App.UI(Sub()
+                       Dialog.DevName_Text.Text = "Dev1b"
+                       Dialog.DevIP_Text.Text = "127.1.1.3"
+                       Dialog.DevPort_Text.Text = "34261"
+                       Dialog.DevAdd_Cmd.PerformClick()
+                       Dialog.UserName.Text = "admin9"
+                       Dialog.DevAdd_Cmd.PerformClick()
+                       Dialog.DevAdd_Cmd.PerformClick()
+                   End Sub)
+            App.WaitClosed(Dialog)
+            App.SelectNode("Dev2")
+            App.Click(Sub() App.Main.RemDev_Cxt.PerformClick())
+            Assert.Equal("Are you sure you want to remove this Device?", App.TakeMessageBox())
+            App.WaitIdle()
+            App.ExitProgram()
+            App.Start()
+            LoginAdmin(App)
+            Assert.Null(App.FindNode("Dev2"))
+            App.SelectNode("Dev1b")
+            Assert.Equal("admin9", App.Cell(App.Main.Admin_List, 0, 2))
+            Dim Device As Device = App.UI(Function() MainMod.CfgMgr.Devices.Cast(Of DictionaryEntry)().Select(Function(E) CType(E.Value, Device)).Single())
+            Assert.Equal("127.1.1.3", Device.IPAddress)
+            Assert.Equal(34261L, Device.Port)
         End Using
     End Sub
 
@@ -153,10 +194,9 @@ Public Class ConfigurationJobTests
             App.UI(Sub() App.Main.Save_Main.PerformClick())
             Assert.Equal(Drawing.Color.Red, App.UI(Function() App.FindNode("AreaDev1").ForeColor))
             App.SelectNode("AreaDev1")
-            App.UI(Sub()
-                       App.Main.Main_Tab.SelectedTab = App.Main.User_Tab
-                       App.Main.User_List.Items(0).Selected = True
-                   End Sub)
+            App.UI(Sub() App.Main.Main_Tab.SelectedTab = App.Main.User_Tab)
+            AppDriver.WaitFor(Function() App.UI(Function() App.Main.User_List.Items.Count = 90))
+            App.UI(Sub() App.Main.User_List.Items(0).Selected = True)
             App.DoubleClick(App.Main.User_List)
             Assert.StartsWith("This Device is part of an Area and cannot be edited.", App.TakeMessageBox())
             App.ExitProgram()

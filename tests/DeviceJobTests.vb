@@ -202,10 +202,9 @@ Public Class DeviceJobTests
             App.AddDevice(App.Main.AddDev_Main, "Dev1", "127.1.1.1")
             App.SelectNode("Dev1")
             ' User 1 is set up here and downloaded: the device resets its password.
-            App.UI(Sub()
-                       App.Main.Main_Tab.SelectedTab = App.Main.User_Tab
-                       App.Main.User_List.Items(0).Selected = True
-                   End Sub)
+            App.UI(Sub() App.Main.Main_Tab.SelectedTab = App.Main.User_Tab)
+            AppDriver.WaitFor(Function() App.UI(Function() App.Main.User_List.Items.Count = 90))
+            App.UI(Sub() App.Main.User_List.Items(0).Selected = True)
             App.DoubleClick(App.Main.User_List)
             Dim Editor As UserEditFrm = App.WaitForm(Of UserEditFrm)()
             App.UI(Sub()

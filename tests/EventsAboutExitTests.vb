@@ -35,7 +35,7 @@ Public Class EventsAboutExitTests
     Public Sub EventViewerStartsTheViewer()
         Using App As New AppDriver
             App.Login("Admin", "")
-            App.UI(Sub() App.Main.EventViewer_Main.PerformClick())
+            App.Click(Sub() App.Main.EventViewer_Main.PerformClick())
             Dim Found As Boolean
             AppDriver.WaitFor(Function()
                                   Using Search As Process = Process.Start(New ProcessStartInfo("pgrep", "-f EventViewerStandIn.exe") With {.UseShellExecute = False})
