@@ -196,6 +196,30 @@ Public Class DeviceJobTests
     End Sub
 
     <Fact>
+    Public Sub ChangePasswordDialogRefusesBadInput()
+        Using App As New AppDriver
+            App.Login("Admin", "")
+            App.AddDevice(App.Main.AddDev_Main, "Dev1", "127.1.1.1")
+            App.Click(Sub() App.Main.Password_Main.PerformClick())
+            Dim Dialog As ChangePasswordFrm = App.WaitForm(Of ChangePasswordFrm)()
+            For Each Entry As String() In {
+                    New String() {"", "newpass1", "newpass1", "Please enter a user name."},
+                    New String() {"user1", "short", "short", "Password must be at least 6 characters long."},
+                    New String() {"user1", "newpass1", "newpass2", "The new password and its confirmation differ."}}
+                App.Click(Sub()
+                              Dialog.UserName_Text.Text = Entry(0)
+                              Dialog.NewPassword_Text.Text = Entry(1)
+                              Dialog.ConfirmPassword_Text.Text = Entry(2)
+                              Dialog.OK_Cmd.PerformClick()
+                          End Sub)
+                Assert.Equal(Entry(3), App.TakeMessageBox())
+            Next
+            App.UI(Sub() Dialog.Cancel_Cmd.PerformClick())
+            App.WaitClosed(Dialog)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AcknowledgeUnlocksAUserLockedByThreeWrongLogins()
         Using Device As New StandInDevice("127.1.1.1"), App As New AppDriver
             LoginAndClear(App)
