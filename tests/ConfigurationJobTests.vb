@@ -67,6 +67,34 @@ Public Class ConfigurationJobTests
     End Sub
 
     <Fact>
+    Public Sub SystemUserIsRenamedAndRePasswordedAndLoggedInUserKeepsLogin()
+        Using App As New AppDriver
+            LoginAdmin(App)
+            AddUser(App, "alice", "alicepw")
+            For Each Entry As String() In {New String() {"alice", "alicia", "newpw1"}, New String() {"Admin", "Boss", "bosspw"}}
+                App.UI(Sub()
+                           App.Main.AppUser_List.SelectedItems.Clear()
+                           App.Main.AppUser_List.Items.Cast(Of ListViewItem)().First(Function(I) I.Text = Entry(0)).Selected = True
+                       End Sub)
+                App.Click(Sub() App.Main.EditUser_Cxt.PerformClick())
+                Dim Dialog As AppUserFrm = App.WaitForm(Of AppUserFrm)()
+                App.UI(Sub()
+                           Dialog.Username_Text.Text = Entry(1)
+                           Dialog.Password_Text.Text = Entry(2)
+                           Dialog.OK_Cmd.PerformClick()
+                       End Sub)
+                App.WaitClosed(Dialog)
+                AppDriver.WaitFor(Function() UserNames(App).Contains(Entry(1)))
+            Next
+            Assert.Equal({"Boss", "alicia"}, UserNames(App))
+            Assert.Equal("Boss", App.UI(Function() MainMod.CfgMgr.CurrentUser.UserName))
+            App.UI(Sub() App.Main.Logout_Main.PerformClick())
+            App.Login("alicia", "newpw1")
+            AppDriver.WaitFor(Function() App.TreeTexts().Contains("System Users"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AreaIsAddedRenamedAndRemovedWithItsDevices()
         Using App As New AppDriver
             LoginAdmin(App)
