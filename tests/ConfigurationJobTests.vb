@@ -211,6 +211,50 @@ Public Class ConfigurationJobTests
     End Sub
 
     <Fact>
+    Public Sub AdminAndLoginModeEditsAreCheckedMarkedAndSaved()
+        Using App As New AppDriver
+            LoginAdmin(App)
+            App.AddDevice(App.Main.AddDev_Main, "Dev1", "127.1.1.1")
+            App.UI(Sub() App.Main.Main_Tab.SelectedTab = App.Main.Admin_Tab)
+            AppDriver.WaitFor(Function() App.UI(Function() App.Main.Admin_List.Items.Count = 3))
+            App.UI(Sub() App.Main.Admin_List.Items(1).Selected = True)
+            App.DoubleClick(App.Main.Admin_List)
+            Dim Admin As AdminEditFrm = App.WaitForm(Of AdminEditFrm)()
+            App.Click(Sub()
+                          Admin.LoginMethodCombo.Text = "Key+Com"
+                          Admin.UserName_Text.Text = ""
+                          Admin.btnSave.PerformClick()
+                      End Sub)
+            Assert.Equal("Please enter a User Name.", App.TakeMessageBox())
+            App.UI(Sub()
+                       Admin.UserName_Text.Text = "admin2"
+                       Admin.btnSave.PerformClick()
+                   End Sub)
+            App.WaitClosed(Admin)
+            AppDriver.WaitFor(Function() App.Cell(App.Main.Admin_List, 1, 7) = "Pending")
+            Assert.Equal(Drawing.Color.Yellow, App.UI(Function() App.Main.Admin_List.Items(1).BackColor))
+            App.UI(Sub() App.Main.Main_Tab.SelectedTab = App.Main.Login_Tab)
+            AppDriver.WaitFor(Function() App.UI(Function() App.Main.Login_List.Items.Count = 30))
+            App.UI(Sub() App.Main.Login_List.Items(0).Selected = True)
+            App.DoubleClick(App.Main.Login_List)
+            Dim Mode As LoginModeEditFrm = App.WaitForm(Of LoginModeEditFrm)()
+            App.UI(Sub()
+                       Mode.StartCombo.Text = "Lock"
+                       Mode.btnSave.PerformClick()
+                   End Sub)
+            App.WaitClosed(Mode)
+            AppDriver.WaitFor(Function() App.Cell(App.Main.Login_List, 0, 2) = "Lock")
+            App.UI(Sub() App.Main.Save_Main.PerformClick())
+            App.ExitProgram()
+            App.Start()
+            LoginAdmin(App)
+            App.SelectNode("Dev1")
+            Assert.Equal("admin2", App.Cell(App.Main.Admin_List, 1, 2))
+            Assert.Equal("Lock", App.Cell(App.Main.Login_List, 0, 2))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AreaDeviceSettingsAreReadOnlyAndSaveMarksDifferences()
         Using App As New AppDriver
             LoginAdmin(App)
