@@ -13,6 +13,7 @@ Partial Public Class MainFrm
     Private Sub Main_Tree_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles Main_Tree.AfterSelect
         Try
             Core.SelectedNode = Me.Main_Tree.SelectedNode
+            If Core.SelectedNode Is Nothing Then Exit Sub
             SaveEnabled = False
             If Main_Tree.SelectedNode.Tag = DevicesTag_Const Then
                 If CfgMgr.CurrentUser Is Nothing Then
@@ -502,7 +503,7 @@ Partial Public Class MainFrm
                     MyArea = CfgMgr.Areas(CStr(MyNode.Tag))
                     MyArea.Devices.Remove(CStr(Core.SelectedNode.Tag))
                 End If
-                Main_Tree.Nodes.Remove(Core.SelectedNode)
+                Core.SelectedNode.Remove()
                 ' Both selection references are cleared so that later actions cannot reach the
                 ' removed node.
                 Main_Tree.SelectedNode = Nothing
@@ -587,7 +588,7 @@ Partial Public Class MainFrm
             If MyResult = MsgBoxResult.Yes Then
                 ' Removing the area node also removes its device child nodes from the tree.
                 CfgMgr.Areas.Remove(CStr(Core.SelectedNode.Tag))
-                Main_Tree.Nodes.Remove(Core.SelectedNode)
+                Core.SelectedNode.Remove()
                 Main_Tree.SelectedNode = Nothing
                 Core.SelectedNode = Nothing
                 Me.Main_Tab.Visible = False

@@ -202,6 +202,21 @@ Public Class AppDriver
         Click(Sub() GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Target, {EventArgs.Empty}))
     End Sub
 
+    ''' <summary>
+    ''' Right-clicks a tree node and picks an item of its menu, as Windows Forms raises it under Mono: the
+    ''' button goes down on the node, the menu's item is clicked, then the button comes up.
+    ''' </summary>
+    Public Sub ContextClick(ByVal Text As String, ByVal Item As MenuItem)
+        Dim Node As TreeNode = FindNode(Text)
+        Dim Args As MouseEventArgs = UI(Function() New MouseEventArgs(MouseButtons.Right, 1, Node.Bounds.X + 2, Node.Bounds.Y + Node.Bounds.Height \ 2, 0))
+        Dim Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+        Click(Sub()
+                  GetType(Control).GetMethod("OnMouseDown", Flags).Invoke(Main.Main_Tree, {Args})
+                  Item.PerformClick()
+                  GetType(Control).GetMethod("OnMouseUp", Flags).Invoke(Main.Main_Tree, {Args})
+              End Sub)
+    End Sub
+
     Public Function Cell(ByVal List As ListView, ByVal Row As Integer, ByVal Column As Integer) As String
         Return UI(Function() List.Items(Row).SubItems(Column).Text)
     End Function

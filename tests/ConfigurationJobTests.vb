@@ -115,9 +115,9 @@ Public Class ConfigurationJobTests
                        Dialog.AreaAdd_Cmd.PerformClick()
                    End Sub)
             App.WaitClosed(Dialog)
-            App.SelectNode("South")
-            App.Click(Sub() App.Main.RemArea_Cxt.PerformClick())
+            App.ContextClick("South", App.Main.RemArea_Cxt)
             App.TakeMessageBox()
+            AppDriver.WaitFor(Function() App.FindNode("South") Is Nothing)
             App.WaitIdle()
             App.ExitProgram()
             App.Start()
@@ -180,6 +180,11 @@ Public Class ConfigurationJobTests
             LoginAdmin(App)
             App.AddDevice(App.Main.AddDev_Main, "Dev1", "127.1.1.1")
             App.AddDevice(App.Main.AddDev_Main, "Dev2", "127.1.1.2")
+            App.AddDevice(App.Main.AddDev_Main, "Dev3", "127.1.1.4")
+            App.AddArea("Plant")
+            App.AddDevice(App.Main.AddDevArea_Main, "DevA", "127.1.1.5")
+            App.SelectNode("Plant")
+            App.AddDevice(App.Main.AddDevArea_Main, "DevB", "127.1.1.6")
             App.SelectNode("Dev1")
             App.DoubleClick(App.Main.Main_Tree)
             Dim Dialog As DeviceFrm = App.WaitForm(Of DeviceFrm)()
@@ -194,14 +199,33 @@ Public Class ConfigurationJobTests
                        Dialog.DevAdd_Cmd.PerformClick()
                    End Sub)
             App.WaitClosed(Dialog)
-            App.SelectNode("Dev2")
-            App.Click(Sub() App.Main.RemDev_Cxt.PerformClick())
-            Assert.Equal("Are you sure you want to remove this Device?", App.TakeMessageBox())
-            App.WaitIdle()
+            ' A standalone device and an area's device from their context menu, then with Edit > Remove:
+            ' each leaves the running tree at once, with no other box.
+            Dim Names As String() = {"Dev2", "DevA", "Dev3", "DevB"}
+            For Index As Integer = 0 To 3
+                Dim Name As String = Names(Index)
+                If Index < 2 Then
+                    App.ContextClick(Name, App.Main.RemDev_Cxt)
+                Else
+                    App.SelectNode(Name)
+                    App.Click(Sub() App.Main.Rem_Main.PerformClick())
+                End If
+                Assert.Equal("Are you sure you want to remove this Device?", App.TakeMessageBox())
+                AppDriver.WaitFor(Function() App.FindNode(Name) Is Nothing)
+                App.WaitIdle()
+            Next
+            Dim Tree As Func(Of String) = Function() App.UI(Function() String.Join(";", App.Main.Main_Tree.Nodes.Cast(Of TreeNode)().Select(
+                Function(N) N.Text & "(" & String.Join(",", N.Nodes.Cast(Of TreeNode)().Select(Function(C) C.Text)) & ")")))
+            Assert.Equal("System Users();Standalone Devices(Dev1b);Plant()", Tree())
             App.ExitProgram()
             App.Start()
             LoginAdmin(App)
-            Assert.Null(App.FindNode("Dev2"))
+            Assert.Equal("System Users();Standalone Devices(Dev1b);Plant()", Tree())
+            Using Conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & AppDriver.DbPath),
+                  Cmd As New Mono.Data.Sqlite.SqliteCommand("SELECT group_concat(Device_Name) FROM Device", Conn)
+                Conn.Open()
+                Assert.Equal("Dev1b", CStr(Cmd.ExecuteScalar()))
+            End Using
             App.SelectNode("Dev1b")
             Assert.Equal("admin9", App.Cell(App.Main.Admin_List, 0, 2))
             Dim Device As Device = App.UI(Function() MainMod.CfgMgr.Devices.Cast(Of DictionaryEntry)().Select(Function(E) CType(E.Value, Device)).Single())
