@@ -113,7 +113,7 @@ Partial Public Class MainFrm
                 UserName = AppUser_List.SelectedItems(0).Text
                 If Not UserName.ToUpper = CfgMgr.CurrentUser.UserName.ToUpper Then
                     'Dont Delete the admin user our current user
-                    UpdateCmd = "DELETE FROM [User] WHERE UserName = ?"
+                    UpdateCmd = "DELETE FROM [User] WHERE UserName = ? AND Device_ID IS NULL AND Area_ID IS NULL"
 
                     OledbCmd = Core_CfgMan.CreateCmd()
                     OledbCmd.CommandText = UpdateCmd

@@ -35,17 +35,47 @@ Public Class ConfigurationJobTests
         Return App.UI(Function() App.Main.AppUser_List.Items.Cast(Of ListViewItem)().Select(Function(I) I.Text).ToList())
     End Function
 
+    ''' <summary>
+    ''' The admin names of Dev1's admin 1, NorthDev's admin 1 and the area North's admin 2, as the window shows them.
+    ''' </summary>
+    Private Function AccountNames(ByVal App As AppDriver) As String
+        Dim Names As New List(Of String)
+        For Each Entry As Object() In {New Object() {"Dev1", 0}, New Object() {"NorthDev", 0}, New Object() {"North", 1}}
+            App.SelectNode(CStr(Entry(0)))
+            Names.Add(App.Cell(App.Main.Admin_List, CInt(Entry(1)), 2))
+        Next
+        App.SelectNode("System Users")
+        Return String.Join(",", Names)
+    End Function
+
     <Fact>
     Public Sub SystemUsersAreAddedRefusedAndRemoved()
         Using App As New AppDriver
             LoginAdmin(App)
+            ' A device, an area's device and the area itself have an admin of the name that a system user gets.
+            App.AddDevice(App.Main.AddDev_Main, "Dev1", "127.1.1.1")
+            App.AddArea("North")
+            App.AddDevice(App.Main.AddDevArea_Main, "NorthDev", "127.1.1.2")
+            App.SelectNode("North")
+            App.UI(Sub() App.Main.Main_Tab.SelectedTab = App.Main.Admin_Tab)
+            AppDriver.WaitFor(Function() App.UI(Function() App.Main.Admin_List.Items.Count = 3))
+            App.UI(Sub() App.Main.Admin_List.Items(1).Selected = True)
+            App.DoubleClick(App.Main.Admin_List)
+            Dim Admin As AdminEditFrm = App.WaitForm(Of AdminEditFrm)()
+            App.UI(Sub()
+                       Admin.LoginMethodCombo.Text = "Key+Com"
+                       Admin.UserName_Text.Text = StandInDevice.AdminName
+                       Admin.btnSave.PerformClick()
+                   End Sub)
+            App.WaitClosed(Admin)
+            App.UI(Sub() App.Main.Save_Main.PerformClick())
             Assert.Equal("", AddUser(App, "alice", "alicepw"))
-            Assert.Equal("", AddUser(App, "bob", "bobpw1"))
-            Assert.Equal({"Admin", "alice", "bob"}, UserNames(App))
+            Assert.Equal("", AddUser(App, StandInDevice.AdminName, "bobpw1"))
+            Assert.Equal({"Admin", "alice", StandInDevice.AdminName}, UserNames(App))
             Assert.Equal("Please enter a user name.", AddUser(App, "", "pw"))
             Assert.Equal("Please enter a password.", AddUser(App, "carol", ""))
             Assert.Equal("The user 'ALICE' already exists.", AddUser(App, "ALICE", "pw"))
-            ' The logged-in user cannot be removed; another can.
+            ' The logged-in user cannot be removed; another can, and the device and area admins of its name stay.
             App.UI(Sub() App.Main.AppUser_List.Items(0).Selected = True)
             App.Click(Sub() App.Main.RemUser_Cxt.PerformClick())
             Assert.Equal("Are you sure you want to remove this User?", App.TakeMessageBox())
@@ -58,11 +88,15 @@ Public Class ConfigurationJobTests
             App.TakeMessageBox()
             App.WaitIdle()
             Assert.Equal({"Admin", "alice"}, UserNames(App))
-            ' The new user logs in.
-            App.UI(Sub() App.Main.Logout_Main.PerformClick())
+            Dim Kept As String = String.Join(",", Enumerable.Repeat(StandInDevice.AdminName, 3))
+            Assert.Equal(Kept, AccountNames(App))
+            App.ExitProgram()
+            App.Start()
+            ' The new user logs in, and the admins are still there.
             App.Login("alice", "alicepw")
             AppDriver.WaitFor(Function() App.TreeTexts().Contains("System Users"))
             Assert.Equal("alice", App.UI(Function() MainMod.CfgMgr.CurrentUser.UserName))
+            Assert.Equal(Kept, AccountNames(App))
         End Using
     End Sub
 
