@@ -156,6 +156,10 @@ Public Class ConfigurationJobTests
             App.ExitProgram()
             App.Start()
             Assert.Equal({"Standalone Devices", "North Hall"}, App.TreeTexts())
+            ' Renamed but never saved nor downloaded: no times after a restart.
+            LoginAdmin(App)
+            App.SelectNode("North Hall")
+            Assert.Equal("/", App.UI(Function() App.Main.SaveTime_Label.Text & "/" & App.Main.DownloadTime_Label.Text))
             Using Conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & AppDriver.DbPath),
                   Cmd As New Mono.Data.Sqlite.SqliteCommand("SELECT (SELECT COUNT(*) FROM Device) + (SELECT COUNT(*) FROM [User] WHERE Area_ID IS NOT NULL) + (SELECT COUNT(*) FROM LoginMode) + (SELECT COUNT(*) FROM BatchSetting)", Conn)
                 Conn.Open()
@@ -262,6 +266,8 @@ Public Class ConfigurationJobTests
             End Using
             App.SelectNode("Dev1b")
             Assert.Equal("admin9", App.Cell(App.Main.Admin_List, 0, 2))
+            ' Its admin's edit was a real save, whose time stays.
+            Assert.InRange(Date.Parse(App.UI(Function() App.Main.SaveTime_Label.Text)), Date.Now.AddMinutes(-5), Date.Now)
             Dim Device As Device = App.UI(Function() MainMod.CfgMgr.Devices.Cast(Of DictionaryEntry)().Select(Function(E) CType(E.Value, Device)).Single())
             Assert.Equal("127.1.1.3", Device.IPAddress)
             Assert.Equal(34261L, Device.Port)
