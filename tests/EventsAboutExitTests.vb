@@ -53,7 +53,8 @@ Public Class EventsAboutExitTests
             App.Login("Admin", "")
             App.Click(Sub() App.Main.About_Main.PerformClick())
             Dim About As AboutFrm = App.WaitForm(Of AboutFrm)()
-            Assert.Equal("Ver: " & Application.ProductVersion, App.UI(Function() About.VersionLabel.Text))
+            ' The program's version in full, with no "+" part of a source revision.
+            Assert.Equal("Ver: " & GetType(MainFrm).Assembly.GetName().Version.ToString(3), App.UI(Function() About.VersionLabel.Text))
             App.UI(Sub() About.CloseCmd.PerformClick())
             App.WaitClosed(About)
             ' No help file ships: Help does nothing.
