@@ -208,9 +208,12 @@ Public Class AppDriver
     ''' </summary>
     Public Sub ContextClick(ByVal Text As String, ByVal Item As MenuItem)
         Dim Node As TreeNode = FindNode(Text)
-        Dim Args As MouseEventArgs = UI(Function() New MouseEventArgs(MouseButtons.Right, 1, Node.Bounds.X + 2, Node.Bounds.Y + Node.Bounds.Height \ 2, 0))
         Dim Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
         Click(Sub()
+                  ' The row where the tree finds the node when the button goes down (its Bounds can lag
+                  ' behind a removal above it).
+                  Dim Row As Integer = Enumerable.Range(0, Main.Main_Tree.Height).First(Function(Y) Main.Main_Tree.GetNodeAt(0, Y) Is Node)
+                  Dim Args As New MouseEventArgs(MouseButtons.Right, 1, Node.Bounds.X + 2, Row + 2, 0)
                   GetType(Control).GetMethod("OnMouseDown", Flags).Invoke(Main.Main_Tree, {Args})
                   Item.PerformClick()
                   GetType(Control).GetMethod("OnMouseUp", Flags).Invoke(Main.Main_Tree, {Args})

@@ -22,6 +22,7 @@ Public Class ConfigurationJobTests
                   End Sub)
         AppDriver.WaitFor(Function() App.UI(Function() Not Dialog.Visible OrElse Application.OpenForms.Count > 2))
         If App.UI(Function() Not Dialog.Visible) Then
+            AppDriver.WaitFor(Function() UserNames(App).Contains(UserName))
             App.WaitIdle()
             Return ""
         End If
@@ -68,6 +69,7 @@ Public Class ConfigurationJobTests
                        Admin.btnSave.PerformClick()
                    End Sub)
             App.WaitClosed(Admin)
+            AppDriver.WaitFor(Function() App.Cell(App.Main.Admin_List, 1, 7) = "Pending")
             App.UI(Sub() App.Main.Save_Main.PerformClick())
             Assert.Equal("", AddUser(App, "alice", "alicepw"))
             Assert.Equal("", AddUser(App, StandInDevice.AdminName, "bobpw1"))
@@ -86,6 +88,7 @@ Public Class ConfigurationJobTests
                    End Sub)
             App.Click(Sub() App.Main.RemUser_Cxt.PerformClick())
             App.TakeMessageBox()
+            AppDriver.WaitFor(Function() UserNames(App).Count = 2)
             App.WaitIdle()
             Assert.Equal({"Admin", "alice"}, UserNames(App))
             Dim Kept As String = String.Join(",", Enumerable.Repeat(StandInDevice.AdminName, 3))

@@ -85,7 +85,8 @@ Public Class DeviceJobTests
             App.AddDevice(App.Main.AddDev_Main, "Dev1", "127.1.1.1")
             Assert.Equal("Use", App.UI(Function() App.Main.cb_UseUserID.Text))
             Upload(App)
-            Assert.Contains("Upload complete.", App.EventTexts())
+            ' The event follows the progress window's close.
+            AppDriver.WaitFor(Function() App.EventTexts().Contains("Upload complete."))
             Assert.Equal("Not", App.UI(Function() App.Main.cb_UseUserID.Text))
             Assert.Equal(StandInDevice.AdminName, App.Cell(App.Main.Admin_List, 0, 2))
             App.UI(Sub() App.Main.Save_Main.PerformClick())
