@@ -37,6 +37,28 @@ Public Class ConfigurationJobTests
     End Function
 
     ''' <summary>
+    ''' Opens AdminEditFrm on admin 2 of the selected area or device, from its Admin tab.
+    ''' </summary>
+    Private Function OpenAdmin2(ByVal App As AppDriver) As AdminEditFrm
+        App.UI(Sub() App.Main.Main_Tab.SelectedTab = App.Main.Admin_Tab)
+        AppDriver.WaitFor(Function() App.UI(Function() App.Main.Admin_List.Items.Count = 3))
+        App.UI(Sub() App.Main.Admin_List.Items(1).Selected = True)
+        App.DoubleClick(App.Main.Admin_List)
+        Return App.WaitForm(Of AdminEditFrm)()
+    End Function
+
+    ''' <summary>
+    ''' The first value that a query reads from the database.
+    ''' </summary>
+    Private Function DbScalar(ByVal Sql As String) As Object
+        Using Conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & AppDriver.DbPath),
+              Cmd As New Mono.Data.Sqlite.SqliteCommand(Sql, Conn)
+            Conn.Open()
+            Return Cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    ''' <summary>
     ''' The admin names of Dev1's admin 1, NorthDev's admin 1 and the area North's admin 2, as the window shows them.
     ''' </summary>
     Private Function AccountNames(ByVal App As AppDriver) As String
@@ -58,11 +80,7 @@ Public Class ConfigurationJobTests
             App.AddArea("North")
             App.AddDevice(App.Main.AddDevArea_Main, "NorthDev", "127.1.1.2")
             App.SelectNode("North")
-            App.UI(Sub() App.Main.Main_Tab.SelectedTab = App.Main.Admin_Tab)
-            AppDriver.WaitFor(Function() App.UI(Function() App.Main.Admin_List.Items.Count = 3))
-            App.UI(Sub() App.Main.Admin_List.Items(1).Selected = True)
-            App.DoubleClick(App.Main.Admin_List)
-            Dim Admin As AdminEditFrm = App.WaitForm(Of AdminEditFrm)()
+            Dim Admin As AdminEditFrm = OpenAdmin2(App)
             App.UI(Sub()
                        Admin.LoginMethodCombo.Text = "Key+Com"
                        Admin.UserName_Text.Text = StandInDevice.AdminName
@@ -163,12 +181,8 @@ Public Class ConfigurationJobTests
             LoginAdmin(App)
             App.SelectNode("North Hall")
             Assert.Equal("/", App.UI(Function() App.Main.SaveTime_Label.Text & "/" & App.Main.DownloadTime_Label.Text))
-            Using Conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & AppDriver.DbPath),
-                  Cmd As New Mono.Data.Sqlite.SqliteCommand("SELECT (SELECT COUNT(*) FROM Device) + (SELECT COUNT(*) FROM [User] WHERE Area_ID IS NOT NULL) + (SELECT COUNT(*) FROM LoginMode) + (SELECT COUNT(*) FROM BatchSetting)", Conn)
-                Conn.Open()
-                ' Only North Hall's master settings stay: 3 admins, 90 users, 30 login modes, 1 batch.
-                Assert.Equal(124L, CLng(Cmd.ExecuteScalar()))
-            End Using
+            ' Only North Hall's master settings stay: 3 admins, 90 users, 30 login modes, 1 batch.
+            Assert.Equal(124L, CLng(DbScalar("SELECT (SELECT COUNT(*) FROM Device) + (SELECT COUNT(*) FROM [User] WHERE Area_ID IS NOT NULL) + (SELECT COUNT(*) FROM LoginMode) + (SELECT COUNT(*) FROM BatchSetting)")))
         End Using
     End Sub
 
@@ -262,11 +276,7 @@ Public Class ConfigurationJobTests
             App.Start()
             LoginAdmin(App)
             Assert.Equal("System Users();Standalone Devices(Dev1b);Plant()", Tree())
-            Using Conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & AppDriver.DbPath),
-                  Cmd As New Mono.Data.Sqlite.SqliteCommand("SELECT group_concat(Device_Name) FROM Device", Conn)
-                Conn.Open()
-                Assert.Equal("Dev1b", CStr(Cmd.ExecuteScalar()))
-            End Using
+            Assert.Equal("Dev1b", CStr(DbScalar("SELECT group_concat(Device_Name) FROM Device")))
             App.SelectNode("Dev1b")
             Assert.Equal("admin9", App.Cell(App.Main.Admin_List, 0, 2))
             ' Its admin's edit was a real save, whose time stays.
@@ -282,11 +292,7 @@ Public Class ConfigurationJobTests
         Using App As New AppDriver
             LoginAdmin(App)
             App.AddDevice(App.Main.AddDev_Main, "Dev1", "127.1.1.1")
-            App.UI(Sub() App.Main.Main_Tab.SelectedTab = App.Main.Admin_Tab)
-            AppDriver.WaitFor(Function() App.UI(Function() App.Main.Admin_List.Items.Count = 3))
-            App.UI(Sub() App.Main.Admin_List.Items(1).Selected = True)
-            App.DoubleClick(App.Main.Admin_List)
-            Dim Admin As AdminEditFrm = App.WaitForm(Of AdminEditFrm)()
+            Dim Admin As AdminEditFrm = OpenAdmin2(App)
             App.Click(Sub()
                           Admin.LoginMethodCombo.Text = "Key+Com"
                           Admin.UserName_Text.Text = ""
