@@ -149,6 +149,8 @@ Public Class AppDriver
                Dialog.AreaAdd_Cmd.PerformClick()
            End Sub)
         WaitClosed(Dialog)
+        ' The node follows the dialog's close, as WaitIdle can pass inside the closing dialog's loop.
+        WaitFor(Function() FindNode(Name) IsNot Nothing)
     End Sub
 
     ''' <summary>
@@ -179,6 +181,7 @@ Public Class AppDriver
         Dim Dialog As DeviceFrm = FillDevice(Menu, Name, Address, Port, StandInDevice.AdminName, StandInDevice.AdminID, StandInDevice.AdminPassword)
         UI(Sub() Dialog.DevAdd_Cmd.PerformClick())
         WaitClosed(Dialog)
+        WaitFor(Function() FindNode(Name) IsNot Nothing)
     End Sub
 
     ''' <summary>
