@@ -181,8 +181,6 @@ Public Class AdminSettings
                 If Not Compare(Core.AdminInfo(i), Value(i)) Then
                     Core.AdminInfo(i) = Value(i)
                     Core.AdminInfo(i).Dirty = True
-                Else
-                    Core.AdminInfo(i).Dirty = False
                 End If
             Next
 

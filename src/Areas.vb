@@ -18,7 +18,7 @@ Public Class Areas
     Dim Core As Core_Struct
     Public Sub Fire_DeviceProcessing(ByVal AreaName As String, ByVal DeviceName As String, ByVal Message As String, ByVal EventType As CfgMan.EventTypeEnum, ByVal PercentDone As Double)
         'Relay Event if set
-        RaiseEvent DeviceProcessing(DeviceName, AreaName, Message, EventType, PercentDone)
+        RaiseEvent DeviceProcessing(AreaName, DeviceName, Message, EventType, PercentDone)
         ' The local event is raised before the parent relay, and the relay is skipped until Load
         ' has stored a parent.
         If Not Core.Parent Is Nothing Then Core.Parent.Fire_DeviceProcessing(AreaName, DeviceName, Message, EventType, PercentDone)

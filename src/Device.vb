@@ -221,11 +221,11 @@ Public Class Device
             Return NewDevice
         Catch ex As Exception
             Call Fire_DeviceProcessing(Core.Parent, Core.Name, ex.Message, EventTypeEnum.ETe_Error, 0)
-        Finally
-            'Cleanup
             If Not NewDevice Is Nothing Then
                 Call NewDevice.Dispose()
             End If
+        Finally
+            'Cleanup
             If Not tcpClient Is Nothing Then
                 tcpClient.Close()
                 tcpClient = Nothing
@@ -601,7 +601,7 @@ Public Class Device
             DeviceCounter = DeviceCounter + 1
         Next I
         'Set EI (calibration setting)
-        For J As Integer = 0 To Core.UserSettings.UserInfo.Length - 1
+        For J As Integer = 0 To MyDevice.UserSettings.UserInfo.Length - 1
             MyDevice.UserSettings.UserInfo(J).CalibrationSetting = CfgMan.UseNotEnum.UNe_Not
         Next J
 

@@ -218,8 +218,9 @@ Public Class DeviceFrm
                         'Checks to see if there is a previous admin
                         If Not Core.MyDevice.AdminSettings.AdminInfo Is Nothing Then
 
-                            'Compares the user names to see if they are different
-                            If MyAdmin.UserName <> Core.MyDevice.AdminSettings.AdminInfo(0).UserName Or _
+                            'Compares the login methods and user names to see if they are different
+                            If MyAdmin.LoginMethod <> Core.MyDevice.AdminSettings.AdminInfo(0).LoginMethod Or _
+                                    MyAdmin.UserName <> Core.MyDevice.AdminSettings.AdminInfo(0).UserName Or _
                                     MyAdmin.UserID <> Core.MyDevice.AdminSettings.AdminInfo(0).UserID Or _
                                     MyAdmin.Password <> Core.MyDevice.AdminSettings.AdminInfo(0).Password Then
 
@@ -592,8 +593,8 @@ Public Class DeviceFrm
 
                     End If
 
-                    'Verifies there are no numbers below 1
-                ElseIf CInt(Holder(i)) < 1 Then
+                    'Verifies the first and last numbers are not below 1 (a 0 between them is ordinary)
+                ElseIf CInt(Holder(i)) < 1 And (i = 0 Or i = 3) Then
 
                     MsgBox("IP address numbers must be greater than 1.")
                     DevIP_Text.Focus()

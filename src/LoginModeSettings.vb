@@ -380,18 +380,14 @@ Public Class LoginModeSettings : Implements IDisposable
         Set(ByVal Value As ModeData())
 
             ' Value(i) replaces element i only when it differs, and is then marked dirty. An
-            ' unchanged element has its Dirty flag cleared, even if it was still dirty from an
-            ' earlier set. A Value with more than 30 elements throws.
+            ' unchanged element keeps its Dirty flag until Save. A Value with more than 30
+            ' elements throws.
             For i As Integer = LBound(Value) To UBound(Value)
 
                 If Not Compare(Core.LoginModeInfo(i), Value(i)) Then
 
                     Core.LoginModeInfo(i) = Value(i)
                     Core.LoginModeInfo(i).Dirty = True
-
-                Else
-
-                    Core.LoginModeInfo(i).Dirty = False
 
                 End If
 

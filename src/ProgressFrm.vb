@@ -144,8 +144,9 @@ Public Class ProgressFrm
             End Select
 
         Catch err As System.Exception
-            ' Only the message is kept, and the form closes before the caller sees the exception.
-            Throw New Exception(err.Message)
+            ' The action runs from the timer tick, where no caller can catch an error, so it is
+            ' shown here before the form closes.
+            MsgBox(err.Message)
         Finally
             Me.Close()
         End Try

@@ -129,10 +129,13 @@ Public Class UserSettings
             ' Get the login type
             Dim LoginType As String
             Dim DeviceID As Integer
+            Dim Condition As String
             If TypeOf Core.Parent.Parent Is Area Then
                 LoginType = "Area_ID"
                 Dim ParentArea As Area = Parent.Parent
                 DeviceID = ParentArea.ID
+                ' As in the constructor, a device of an area has login modes of its own.
+                If Parent.ID <> -1 Then Condition = " AND Device_ID = ?"
             Else
                 LoginType = "Device_ID"
                 DeviceID = Parent.ID
@@ -147,8 +150,9 @@ Public Class UserSettings
                     Dim LoginModeID As Integer
                     ' The login mode ID is looked up again for each changed user from its login
                     ' mode number and the parent key.
-                    LoginModeSelect = "SELECT LoginMode_ID FROM [LoginMode] WHERE " & LoginType & " = " & DeviceID & " AND LoginMode_Number = " & User.LoginMode
+                    LoginModeSelect = "SELECT LoginMode_ID FROM [LoginMode] WHERE " & LoginType & " = " & DeviceID & " AND LoginMode_Number = " & User.LoginMode & Condition
                     CmdSave.CommandText = LoginModeSelect
+                    If Condition IsNot Nothing Then CmdSave.Parameters.AddWithValue("@Device_ID", Parent.ID)
                     MyReader = CmdSave.ExecuteReader
                     MyReader.Read()
                     If MyReader.HasRows Then
@@ -261,13 +265,11 @@ Public Class UserSettings
         End Get
         Set(ByVal Value As CfgMan.UserData())
             ' Value is matched slot by slot against the current array. A Value with more than 90
-            ' entries raises an index error. Unchanged slots have their Dirty flag reset to False.
+            ' entries raises an index error. Unchanged slots keep their Dirty flag until Save.
             For I As Integer = LBound(Value) To UBound(Value)
                 If Not Compare(Core.UserInfo(I), Value(I)) Then
                     Core.UserInfo(I) = Value(I)
                     Core.UserInfo(I).Dirty = True
-                Else
-                    Core.UserInfo(I).Dirty = False
                 End If
             Next
         End Set

@@ -66,6 +66,16 @@ Public Class AppDriver
         End Get
     End Property
 
+    ''' <summary>
+    ''' The first value that a query reads from the database.
+    ''' </summary>
+    Public Shared Function DbScalar(ByVal Sql As String) As Object
+        Using Conn As New SqliteConnection("Data Source=" & DbPath), Cmd As New SqliteCommand(Sql, Conn)
+            Conn.Open()
+            Return Cmd.ExecuteScalar()
+        End Using
+    End Function
+
     Public Shared Sub WaitFor(ByVal Condition As Func(Of Boolean), Optional ByVal Seconds As Integer = 15)
         Dim Until As DateTime = DateTime.Now.AddSeconds(Seconds)
         Do Until Condition()

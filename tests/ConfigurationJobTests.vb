@@ -48,17 +48,6 @@ Public Class ConfigurationJobTests
     End Function
 
     ''' <summary>
-    ''' The first value that a query reads from the database.
-    ''' </summary>
-    Private Function DbScalar(ByVal Sql As String) As Object
-        Using Conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & AppDriver.DbPath),
-              Cmd As New Mono.Data.Sqlite.SqliteCommand(Sql, Conn)
-            Conn.Open()
-            Return Cmd.ExecuteScalar()
-        End Using
-    End Function
-
-    ''' <summary>
     ''' The admin names of Dev1's admin 1, NorthDev's admin 1 and the area North's admin 2, as the window shows them.
     ''' </summary>
     Private Function AccountNames(ByVal App As AppDriver) As String
@@ -182,7 +171,7 @@ Public Class ConfigurationJobTests
             App.SelectNode("North Hall")
             Assert.Equal("/", App.UI(Function() App.Main.SaveTime_Label.Text & "/" & App.Main.DownloadTime_Label.Text))
             ' Only North Hall's master settings stay: 3 admins, 90 users, 30 login modes, 1 batch.
-            Assert.Equal(124L, CLng(DbScalar("SELECT (SELECT COUNT(*) FROM Device) + (SELECT COUNT(*) FROM [User] WHERE Area_ID IS NOT NULL) + (SELECT COUNT(*) FROM LoginMode) + (SELECT COUNT(*) FROM BatchSetting)")))
+            Assert.Equal(124L, CLng(AppDriver.DbScalar("SELECT (SELECT COUNT(*) FROM Device) + (SELECT COUNT(*) FROM [User] WHERE Area_ID IS NOT NULL) + (SELECT COUNT(*) FROM LoginMode) + (SELECT COUNT(*) FROM BatchSetting)")))
         End Using
     End Sub
 
@@ -192,14 +181,14 @@ Public Class ConfigurationJobTests
             LoginAdmin(App)
             App.Click(Sub() App.Main.AddDev_Main.PerformClick())
             Dim Dialog As DeviceFrm = App.WaitForm(Of DeviceFrm)()
-            ' First page: name, IP address, port.
+            ' First page: name, IP address, port. A 0 between the first and last numbers passes on to the port check.
             For Each Entry As String() In {
                     New String() {"", "127.1.1.1", "34260", "Please enter a name."},
                     New String() {"D", "1.2.3", "34260", "IP address must be in this format: xxx.xxx.xxx.xxx"},
                     New String() {"D", "300.1.1.1", "34260", "IP address numbers must be less then 256"},
-                    New String() {"D", "127.0.1.1", "34260", "IP address numbers must be greater than 1."},
-                    New String() {"D", "127.1.1.1", "", "Please enter a port."},
-                    New String() {"D", "127.1.1.1", "port", "Port must be numeric."}}
+                    New String() {"D", "127.1.1.0", "34260", "IP address numbers must be greater than 1."},
+                    New String() {"D", "127.0.1.1", "", "Please enter a port."},
+                    New String() {"D", "127.0.1.1", "port", "Port must be numeric."}}
                 App.Click(Sub()
                               Dialog.DevName_Text.Text = Entry(0)
                               Dialog.DevIP_Text.Text = Entry(1)
@@ -276,7 +265,7 @@ Public Class ConfigurationJobTests
             App.Start()
             LoginAdmin(App)
             Assert.Equal("System Users();Standalone Devices(Dev1b);Plant()", Tree())
-            Assert.Equal("Dev1b", CStr(DbScalar("SELECT group_concat(Device_Name) FROM Device")))
+            Assert.Equal("Dev1b", CStr(AppDriver.DbScalar("SELECT group_concat(Device_Name) FROM Device")))
             App.SelectNode("Dev1b")
             Assert.Equal("admin9", App.Cell(App.Main.Admin_List, 0, 2))
             ' Its admin's edit was a real save, whose time stays.

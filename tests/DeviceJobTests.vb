@@ -53,6 +53,25 @@ Public Class DeviceJobTests
         App.UI(Sub() App.Main.cb_AutoLogout.SelectedIndex = App.Main.cb_AutoLogout.FindStringExact(Value))
     End Sub
 
+    ''' <summary>
+    ''' Sets up user 1 of the selected area or device in its User tab (Com, user1, U1).
+    ''' </summary>
+    Private Sub SetUpUser1(ByVal App As AppDriver)
+        App.UI(Sub() App.Main.Main_Tab.SelectedTab = App.Main.User_Tab)
+        AppDriver.WaitFor(Function() App.UI(Function() App.Main.User_List.Items.Count = 90))
+        App.UI(Sub() App.Main.User_List.Items(0).Selected = True)
+        App.DoubleClick(App.Main.User_List)
+        Dim Editor As UserEditFrm = App.WaitForm(Of UserEditFrm)()
+        App.UI(Sub()
+                   Editor.LoginMethodCombo.Text = "Com"
+                   Editor.UserName.Text = "user1"
+                   Editor.UserID.Text = "U1"
+                   Editor.btnSave.PerformClick()
+               End Sub)
+        App.WaitIdle()
+        AppDriver.WaitFor(Function() App.Cell(App.Main.User_List, 0, 2) = "user1")
+    End Sub
+
     Private Sub LoginAndClear(ByVal App As AppDriver)
         App.Login("Admin", "")
         AppDriver.WaitFor(Function() App.TreeTexts().Contains("System Users"))
@@ -90,11 +109,23 @@ Public Class DeviceJobTests
             Assert.Equal("Not", App.UI(Function() App.Main.cb_UseUserID.Text))
             Assert.Equal(StandInDevice.AdminName, App.Cell(App.Main.Admin_List, 0, 2))
             App.UI(Sub() App.Main.Save_Main.PerformClick())
+            ' The device's admin 1 logs in by Com; its Properties offer Key+Com alone, which is then kept.
+            Assert.Equal("Com", App.Cell(App.Main.Admin_List, 0, 1))
+            App.DoubleClick(App.Main.Main_Tree)
+            Dim Dialog As DeviceFrm = App.WaitForm(Of DeviceFrm)()
+            App.UI(Sub()
+                       Dialog.DevAdd_Cmd.PerformClick()
+                       Dialog.LoginMethodCombo.Text = "Key+Com"
+                       Dialog.DevAdd_Cmd.PerformClick()
+                       Dialog.DevAdd_Cmd.PerformClick()
+                   End Sub)
+            App.WaitClosed(Dialog)
             App.ExitProgram()
             App.Start()
             App.Login("Admin", "")
             App.SelectNode("Dev1")
             Assert.Equal("Not", App.UI(Function() App.Main.cb_UseUserID.Text))
+            Assert.Equal("Key+Com", App.Cell(App.Main.Admin_List, 0, 1))
         End Using
     End Sub
 
@@ -154,12 +185,15 @@ Public Class DeviceJobTests
             App.AddDevice(App.Main.AddDevArea_Main, "AreaDev2", "127.1.1.2")
             App.SelectNode("Area1")
             SetAutoLogout(App, "10min")
+            SetUpUser1(App)
             App.UI(Sub() App.Main.Save_Main.PerformClick())
             Assert.Equal(Drawing.Color.Red, App.UI(Function() App.FindNode("AreaDev1").ForeColor))
             Download(App, All:=True)
             Assert.Contains("BN Use,10min,Off", First.Log())
             Assert.Contains("BN Use,10min,Off", Second.Log())
             Assert.Equal(Drawing.Color.Black, App.UI(Function() App.FindNode("AreaDev1").ForeColor))
+            ' Each device's saved user 1 points at a login mode of that device, not at the area's.
+            Assert.Equal(0L, CLng(AppDriver.DbScalar("SELECT COUNT(*) FROM [User] JOIN LoginMode ON [User].LoginMode_ID = LoginMode.LoginMode_ID WHERE [User].Device_ID IS NOT LoginMode.Device_ID")))
         End Using
     End Sub
 
@@ -227,18 +261,7 @@ Public Class DeviceJobTests
             App.AddDevice(App.Main.AddDev_Main, "Dev1", "127.1.1.1")
             App.SelectNode("Dev1")
             ' User 1 is set up here and downloaded: the device resets its password.
-            App.UI(Sub() App.Main.Main_Tab.SelectedTab = App.Main.User_Tab)
-            AppDriver.WaitFor(Function() App.UI(Function() App.Main.User_List.Items.Count = 90))
-            App.UI(Sub() App.Main.User_List.Items(0).Selected = True)
-            App.DoubleClick(App.Main.User_List)
-            Dim Editor As UserEditFrm = App.WaitForm(Of UserEditFrm)()
-            App.UI(Sub()
-                       Editor.LoginMethodCombo.Text = "Com"
-                       Editor.UserName.Text = "user1"
-                       Editor.UserID.Text = "U1"
-                       Editor.btnSave.PerformClick()
-                   End Sub)
-            App.WaitIdle()
+            SetUpUser1(App)
             App.UI(Sub() App.Main.Save_Main.PerformClick())
             Download(App, All:=False)
             ChangePassword(App, "user1", "U1", "", "userpw1")
