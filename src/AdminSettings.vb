@@ -49,6 +49,7 @@ Public Class AdminSettings
                         SQL = "INSERT into [User] (Registration_Number, DeviceUserID, UserName, [Password], ResetPassword, PasswordExpire, LoginMethod, " & Device_AreaColumn & SQL1 & ", User_Group_ID) VALUES (" & i & ", ?, ?, ?, " & Admin1.ResetPassword & ", " & Admin1.PasswordExpire & ", " & Admin1.LoginMethod & ", " & AreaID & SQL2 & ", " & 2 & ")"
                     End If
 
+                    If Not Cmd Is Nothing Then Cmd.Dispose()
                     Cmd = CfgMgr.CreateCmd
                     Cmd.CommandText = SQL
                     If Not (Admin1.UserName Is Nothing Or i > 1) Then

@@ -94,7 +94,7 @@ Public Class AppUserFrm
 
                 Me.Text = "Edit System User"
                 Username_Text.Text = Core.Username
-                Core.Password = System.Text.Encoding.ASCII.GetString(System.Convert.FromBase64String(Core.Password))
+                Core.Password = System.Text.Encoding.UTF8.GetString(System.Convert.FromBase64String(Core.Password))
                 Password_Text.Text = Core.Password
 
             End If

@@ -50,7 +50,7 @@ Public Class Areas
             MyDataSet = New System.Data.DataSet
             MyDataAdapter.Fill(MyDataSet)
             For Each MyRecord As DataRow In MyDataSet.Tables(0).Rows
-                If Not MyRecord.Item(1) Is DBNull.Value Then Name = CType(MyRecord.Item(1), String)
+                If Not MyRecord.Item(1) Is DBNull.Value Then Name = CType(MyRecord.Item(1), String) Else Name = Nothing
                 If Not MyRecord.Item(2) Is DBNull.Value Then
                     TempString = CStr(MyRecord.Item(2))
                     ' A stored midnight and a null column both give the same CDate midnight value,

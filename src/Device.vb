@@ -370,7 +370,7 @@ Public Class Device
                         UserID = AdminInfo.UserID
 
                         Dim byteArray() As Byte = Convert.FromBase64String(AdminInfo.Password)
-                        Password = System.Text.Encoding.ASCII.GetString(byteArray)
+                        Password = System.Text.Encoding.UTF8.GetString(byteArray)
 
                         Exit For
                     End If

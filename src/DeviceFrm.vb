@@ -463,7 +463,7 @@ Public Class DeviceFrm
                 .AdminInfo(0).LoginMethod = CfgMan.TextToLoginMethodEnum(LoginMethodCombo.Text)
                 .AdminInfo(0).UserName = UserName.Text.Trim
                 .AdminInfo(0).UserID = UserID.Text.Trim
-                .AdminInfo(0).Password = Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(Password.Text.Trim))
+                .AdminInfo(0).Password = Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(Password.Text))
 
             End With
 
@@ -549,7 +549,7 @@ Public Class DeviceFrm
         Else
 
             'Creates the pattern that the ip address has to be
-            Pattern = "\b(\d{1,3}\.){3}\d{1,3}\b"
+            Pattern = "^(\d{1,3}\.){3}\d{1,3}$"
 
             'Verifies the pattern
             If Not Regex.Match(Temp, Pattern).Success Or _

@@ -73,6 +73,10 @@ Public Class Devices
 
             For Each r As System.Data.DataRow In DevDataSet.Tables(0).Rows
 
+                ' Each row starts empty, so a null column does not keep the previous row's value.
+                MyName = Nothing
+                MyIP = Nothing
+                MyPort = 0
                 If r(1) IsNot System.DBNull.Value Then
                     MyName = CStr(r(1))
                 End If

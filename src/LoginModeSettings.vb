@@ -97,6 +97,7 @@ Public Class LoginModeSettings : Implements IDisposable
                                             DeviceIDValue & _
                                             DeviceIDWhereValue & ")"
 
+                If InsertCmd IsNot Nothing Then InsertCmd.Dispose()
                 InsertCmd = MainMod.CfgMgr.CreateCmd
                 InsertCmd.CommandText = SQL
                 InsertCmd.ExecuteNonQuery()

@@ -409,7 +409,7 @@ Partial Public Class MainFrm
             Else
                 'we are doing a receive so this will be the Master device records returned
                 MyList = UploadData
-                CurrentPassword = Admin_List.Items(0).SubItems(4).Text
+                If Admin_List.Items.Count > 0 Then CurrentPassword = Admin_List.Items(0).SubItems(4).Text
             End If
 
             Admin_List.Items.Clear()

@@ -149,6 +149,7 @@ Partial Public Class MainFrm
                 ' its stored width.
                 Dim MyGraphics As Graphics = Me.CreateGraphics
                 Dim CellContentWidth As Int32 = CInt(MyGraphics.MeasureString(Msg, Msg_List.Font).Width)
+                MyGraphics.Dispose()
                 If CellContentWidth > Event_Col.Width Then
                     Event_Col.Width = CellContentWidth
                 End If

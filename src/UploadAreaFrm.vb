@@ -45,6 +45,7 @@ Public Class UploadAreaFrm
                     Dim FontWidth As Integer
                     grfx = Me.CreateGraphics
                     sizeF = grfx.MeasureString(Dev.Name, Me.AreaDevice_List.Font)
+                    grfx.Dispose()
                     FontWidth = CInt(sizeF.Width)
 
                     ' The column only grows, so it ends as wide as the longest name, and never

@@ -72,6 +72,7 @@ Public Class User
             Throw New Exception(ThisException.Message)
         Finally
             If DR IsNot Nothing Then DR.Close()
+            If MyComm IsNot Nothing Then MyComm.Dispose()
         End Try
     End Sub
 End Class
