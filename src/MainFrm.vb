@@ -92,6 +92,10 @@ Partial Public Class MainFrm
         MyBase.Dispose(disposing)
     End Sub
 
+#End Region
+
+#Region " Windows Form Designer generated variables "
+
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 

@@ -3,10 +3,6 @@ Imports System.Data.OleDb
 Partial Public Class MainFrm
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
-#End Region
-
 #Region " External calls and declarations "
 
     Public Enum NodeTypeEnum

@@ -3,9 +3,6 @@ Option Explicit On
 Partial Public Class MainFrm
     Inherits System.Windows.Forms.Form
 
-#Region " InBoundTrigger "
-
-#End Region
 #Region " Save "
 
     ''' <summary>

@@ -2,9 +2,6 @@ Option Explicit On
 Partial Public Class MainFrm
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-#End Region
-
     ''' <summary>
     ''' Chooses which panels to show from the selected node. The devices folder, the users folder,
     ''' and area/device nodes each get their own layout. When nobody is signed in, only the sign-in
