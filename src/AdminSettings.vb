@@ -1,5 +1,4 @@
 Imports System.Data.OleDb
-Imports System.Security.Cryptography
 
 Public Class AdminSettings
     Implements System.IDisposable

@@ -1,4 +1,3 @@
-Imports System.Security.Cryptography
 Imports System.Text
 Imports System.Data.OleDb
 

@@ -3,11 +3,7 @@ Option Explicit On
 Option Infer On
 
 Imports System.IO
-Imports System.IO.Ports
-Imports CFG300
-Imports ConfigTypes
 Imports SelsaVia.CfgMan
-Imports SelsaVia.WarningCodeValues
 Imports SelsaVia.MainMod
 
 Partial Public Class MainFrm
