@@ -67,7 +67,7 @@ Public Class AdminEditFrm
 
             Password_Text.Text = ResultAsciiString
 
-            If Core.MyListItem.SubItems(5).Text = "True" Then
+            If Core.MyListItem.SubItems(5).Text = TrueStr_Const Then
                 ResetPassword_CB.Checked = True
             End If
             PasswordExpireCombo.Text = Core.MyListItem.SubItems(6).Text
@@ -108,8 +108,8 @@ Public Class AdminEditFrm
                 End If
 
                 If Password_Text.Visible Then
-                    If Password_Text.Text.Length < 6 Then
-                        MsgBox("Password must be at least " & 6 & " characters long.")
+                    If Password_Text.Text.Length < MinPwdLength_Const Then
+                        MsgBox("Password must be at least " & MinPwdLength_Const & " characters long.")
                         Password_Text.Focus()
                         Exit Sub
                     End If
@@ -149,14 +149,14 @@ Public Class AdminEditFrm
                 End If
 
                 If ResetPassword_CB.Checked = True Then
-                    If .SubItems(5).Text <> "True" Then
+                    If .SubItems(5).Text <> TrueStr_Const Then
                         'Password reset
-                        .SubItems(5).Text = "True"
+                        .SubItems(5).Text = TrueStr_Const
                         Core.UpdateRec = True
                     End If
                 Else
-                    If .SubItems(5).Text <> "False" Then
-                        .SubItems(5).Text = "False"
+                    If .SubItems(5).Text <> FalseStr_Const Then
+                        .SubItems(5).Text = FalseStr_Const
                         Core.UpdateRec = True
                     End If
                 End If

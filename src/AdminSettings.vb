@@ -10,7 +10,7 @@ Public Class AdminSettings
     Private Core As Core_Struct
 
     Public Sub New()
-        ReDim Core.AdminInfo(2)
+        ReDim Core.AdminInfo(NumAdmins_Const - 1)
     End Sub
 
     Public Sub New(ByVal Parent As Device, ByVal Admin1 As CfgMan.AdminData)
@@ -31,7 +31,7 @@ Public Class AdminSettings
                     Dim Area_Temp As Area = CType(.Parent, Area)
                     AreaID = Area_Temp.ID
 
-                    If .ID <> -1 Then
+                    If .ID <> DummyValue_Const Then
                         SQL1 = ", Device_ID"
                         SQL2 = ", " & .ID
                     End If
@@ -41,11 +41,11 @@ Public Class AdminSettings
                 End If
 
                 Dim i As Integer
-                For i = 1 To 3
+                For i = 1 To NumAdmins_Const
                     If Admin1.UserName Is Nothing Or i > 1 Then
-                        SQL = "INSERT into [User] (Registration_Number, " & Device_AreaColumn & SQL1 & ", User_Group_ID) VALUES (" & i & ", " & AreaID & SQL2 & ", " & 2 & ")"
+                        SQL = "INSERT into [User] (Registration_Number, " & Device_AreaColumn & SQL1 & ", User_Group_ID) VALUES (" & i & ", " & AreaID & SQL2 & ", " & AdminGroup_Const & ")"
                     Else
-                        SQL = "INSERT into [User] (Registration_Number, DeviceUserID, UserName, [Password], ResetPassword, PasswordExpire, LoginMethod, " & Device_AreaColumn & SQL1 & ", User_Group_ID) VALUES (" & i & ", ?, ?, ?, " & Admin1.ResetPassword & ", " & Admin1.PasswordExpire & ", " & Admin1.LoginMethod & ", " & AreaID & SQL2 & ", " & 2 & ")"
+                        SQL = "INSERT into [User] (Registration_Number, DeviceUserID, UserName, [Password], ResetPassword, PasswordExpire, LoginMethod, " & Device_AreaColumn & SQL1 & ", User_Group_ID) VALUES (" & i & ", ?, ?, ?, " & Admin1.ResetPassword & ", " & Admin1.PasswordExpire & ", " & Admin1.LoginMethod & ", " & AreaID & SQL2 & ", " & AdminGroup_Const & ")"
                     End If
 
                     If Not Cmd Is Nothing Then Cmd.Dispose()
@@ -60,7 +60,7 @@ Public Class AdminSettings
                 Next
 
                 If Not SQL1 Is Nothing Then SQL1 = " AND " & SQL1.Remove(0, 2) & " = " & SQL2.Remove(0, 2)
-                SQL = "SELECT * FROM [User] WHERE User_Group_ID = " & 2 & " AND " & Device_AreaColumn & " = " & AreaID & SQL1
+                SQL = "SELECT * FROM [User] WHERE User_Group_ID = " & AdminGroup_Const & " AND " & Device_AreaColumn & " = " & AreaID & SQL1
                 SQL = SQL & " ORDER BY Registration_Number"
 
                 Da = New System.Data.OleDb.OleDbDataAdapter(SQL, CfgMgr.Connection)
@@ -82,7 +82,7 @@ Public Class AdminSettings
 
     Public Sub Load(ByVal MyDataSet As DataSet, ByVal Parent As Device)
         Core.Parent = Parent
-        CreateAdminArray(MyDataSet.Tables("AdminData"))
+        CreateAdminArray(MyDataSet.Tables(AdminDataTable_Const))
     End Sub
 
     Public Sub Save()
@@ -112,7 +112,7 @@ Public Class AdminSettings
                     Cmd.CommandText = SQL
                     Cmd.ExecuteNonQuery()
 
-                    LogEntry = "Record Saved: (Admin " & Admin.RegistrationNumber & ") Login Method: " & CfgMan.LoginMethodEnumToText(Admin.LoginMethod) & _
+                    LogEntry = RecordSaved_Const & "(Admin " & Admin.RegistrationNumber & ") Login Method: " & CfgMan.LoginMethodEnumToText(Admin.LoginMethod) & _
                                 ", User name: " & Admin.UserName & ", User ID: " & Admin.UserID & _
                                 ", Password Expire: " & CfgMan.PasswordExpireEnumToText(Admin.PasswordExpire)
 
@@ -134,7 +134,7 @@ Public Class AdminSettings
     End Sub
 
     Private Sub CreateAdminArray(ByVal AdminTable As DataTable)
-        ReDim Core.AdminInfo(2)
+        ReDim Core.AdminInfo(NumAdmins_Const - 1)
 
         Dim i As Integer
         For Each Row As DataRow In AdminTable.Rows

@@ -140,14 +140,14 @@ Public Class AppUserFrm
 
             If CheckAppUser = "" Then
 
-                If Username.Length > 50 Then
+                If Username.Length > AppUserLength_Const Then
                     CheckAppUser = "User name exceeds the maximum length."
                 End If
 
                 If CheckAppUser = "" Then
                     Password = System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(Password))
 
-                    If Password.Length > 20 Then
+                    If Password.Length > AppPwdLength_Const Then
                         CheckAppUser = "Password exceeds the maximum length."
                     End If
 

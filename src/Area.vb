@@ -65,7 +65,7 @@ Public Class Area
         Core.Name = Name
         Core.Parent = Parent
         ' A new area starts with an empty master device and default admin data.
-        Core.MasterDevice = New Device(-1, "", "0.0.0.0", -1, New CfgMan.AdminData, Me)
+        Core.MasterDevice = New Device(DummyValue_Const, "", DummyIP_Const, DummyValue_Const, New CfgMan.AdminData, Me)
         Core.Devices = New Devices(Me)
     End Sub
 
@@ -83,14 +83,14 @@ Public Class Area
 
             ' Retrieve the area settings record
 
-            rsData = GetSettings(CInt(ID), -1)
+            rsData = GetSettings(CInt(ID), DummyValue_Const)
             ' Load the Master Device - Get the area setting for the Master device
 
             Core.MasterDevice = New Device
 
             ' The master device is filled from the area settings record, not from a device row,
             ' and holds the settings pushed to every device.
-            Core.MasterDevice.Load(-1, "", "0.0.0.0", -1, Nothing, Nothing, rsData, Me)
+            Core.MasterDevice.Load(DummyValue_Const, "", DummyIP_Const, DummyValue_Const, Nothing, Nothing, rsData, Me)
 
             ' Load subordinate devices
             Core.Devices = New Devices
@@ -214,7 +214,7 @@ Public Class Area
 
                 ' The progress event is raised only for a rename.
                 If Core.Dirty = True Then
-                    progress_message = "Record Saved: Area Name: " & Core.Name
+                    progress_message = RecordSaved_Const & "Area Name: " & Core.Name
 
                     ' Raise event
                     Fire_DeviceProcessing(Me, "", progress_message, CfgMan.EventTypeEnum.ETe_Information, 0)
@@ -349,7 +349,7 @@ Public Class Area
     ''' </summary>
     Public ReadOnly Property Key() As String
         Get
-            Key = "Area_" & CStr(Core.ID)
+            Key = Area_KeyPrefix & CStr(Core.ID)
         End Get
     End Property
     Public ReadOnly Property Parent() As CfgMan

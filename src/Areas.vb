@@ -56,23 +56,23 @@ Public Class Areas
                     ' A stored midnight and a null column both give the same CDate midnight value,
                     ' so the two cannot be told apart. The string match and Date.Parse both follow
                     ' the current culture's time format.
-                    If TempString = "12:00:00 AM" Then
-                        StartTime = CDate("12:00:00 AM")
+                    If TempString = InitialDate_Const Then
+                        StartTime = CDate(InitialDate_Const)
                     Else
                         StartTime = Date.Parse(TempString)
                     End If
                 Else
-                    StartTime = CDate("12:00:00 AM")
+                    StartTime = CDate(InitialDate_Const)
                 End If
                 If Not MyRecord.Item(3) Is DBNull.Value Then
                     TempString = CStr(MyRecord.Item(3))
-                    If TempString = "12:00:00 AM" Then
-                        EndTime = CDate("12:00:00 AM")
+                    If TempString = InitialDate_Const Then
+                        EndTime = CDate(InitialDate_Const)
                     Else
                         EndTime = Date.Parse(TempString)
                     End If
                 Else
-                    EndTime = CDate("12:00:00 AM")
+                    EndTime = CDate(InitialDate_Const)
                 End If
                 Dim NewArea As New Area
                 ' Column 0 must hold the area ID; a null there makes CLng throw.
@@ -242,7 +242,7 @@ Public Class BatchSettings
                 ID = CInt(CType(Parent.Parent, Area).ID)
                 ' A device ID of -1 leaves NameEnd and TempQuote as Nothing, which add nothing to
                 ' the strings, so the row is keyed by Area_ID alone.
-                If Parent.ID <> -1 Then
+                If Parent.ID <> DummyValue_Const Then
                     NameEnd = ", Device_ID"
                     TempQuote = ", " & CStr(Parent.ID)
                 End If
@@ -252,7 +252,7 @@ Public Class BatchSettings
             End If
             ' New rows start with Auto_Logout 3 and Screen_Change_On_Logout 1. Other columns are
             ' left to the database.
-            SearchCriteria = "INSERT into BatchSetting (Auto_Logout, Screen_Change_On_Logout, " & NameMid & NameEnd & ") VALUES (" & CStr(3) & ", " & CStr(1) & ", " & CStr(ID) & TempQuote & ")"
+            SearchCriteria = "INSERT into BatchSetting (Auto_Logout, Screen_Change_On_Logout, " & NameMid & NameEnd & ") VALUES (" & CStr(CInt(CfgMan.AutoLogoutEnum.ALe_5min)) & ", " & CStr(CInt(CfgMan.OnOffEnum.OOe_Off)) & ", " & CStr(ID) & TempQuote & ")"
             CRec = MainMod.CfgMgr.CreateCmd
             CRec.CommandText = SearchCriteria
             CRec.ExecuteNonQuery()
@@ -288,7 +288,7 @@ Public Class BatchSettings
         Core.Parent = Parent
         ' The data set must hold a table named "BatchData". Any other name yields Nothing and
         ' CreateBatch fails on it.
-        CreateBatch(MyDataSet.Tables("BatchData"))
+        CreateBatch(MyDataSet.Tables(BatchDataTable_Const))
     End Sub
     Public Sub Save()
         Dim TempSQL As String
@@ -306,7 +306,7 @@ Public Class BatchSettings
             RecordEdit.CommandText = TempSQL
             RecordEdit.ExecuteNonQuery()
             Dim Message As String
-            Message = "Record Saved: (Batch) User ID Use/Not: " & CfgMan.UseNotEnumToText(Core.UserIDUse) & ", Auto Logout: " & CfgMan.AutoLogoutEnumToText(Core.AutoLogout) & ", Display change without Login: " & CfgMan.OnOffEnumToText(Core.ScreenChangeOnLogout) & ", Sign record Use/Not: " & CfgMan.UseNotEnumToText(Core.EsignUse) & ", Batch stop sign record: " & CfgMan.OnOffEnumToText(Core.EsignOnStop) & ", Sign record User ID: " & CfgMan.UseNotEnumToText(Core.EsignUserIDUse)
+            Message = RecordSaved_Const & "(Batch) User ID Use/Not: " & CfgMan.UseNotEnumToText(Core.UserIDUse) & ", Auto Logout: " & CfgMan.AutoLogoutEnumToText(Core.AutoLogout) & ", Display change without Login: " & CfgMan.OnOffEnumToText(Core.ScreenChangeOnLogout) & ", Sign record Use/Not: " & CfgMan.UseNotEnumToText(Core.EsignUse) & ", Batch stop sign record: " & CfgMan.OnOffEnumToText(Core.EsignOnStop) & ", Sign record User ID: " & CfgMan.UseNotEnumToText(Core.EsignUserIDUse)
             Core.Parent.Fire_DeviceProcessing(Nothing, "", Message, CfgMan.EventTypeEnum.ETe_Information, 0)
             ' Dirty is cleared only after the update and the event succeed, so a failed Save is
             ' retried by the next one.

@@ -157,7 +157,7 @@ Public Class Device
 
                 If Core.Dirty Then
                     'Write Audit Trail (Device updated)
-                    EventStr = "Record Saved: Device Name: " & Core.Name _
+                    EventStr = RecordSaved_Const & "Device Name: " & Core.Name _
                         & ", IP Address: " & Core.IPAddress & ", Port: " & Core.Port
                     Call Fire_DeviceProcessing(Core.Parent, Core.Name, EventStr, EventTypeEnum.ETe_Information, 0)
                 End If
@@ -1155,7 +1155,7 @@ Public Class Device
                 End With
 
                 'Get Login Modes
-                ReDim MyModes(29)
+                ReDim MyModes(NumLoginModes_Const - 1)
                 For I = 0 To Core.LoginModeSettings.LoginModeInfo.Length - 1
                     MyModes(I) = SourceDevice.LoginModeSettings.LoginModeInfo(I)
                     MyModes(I).ID = Core.LoginModeSettings.LoginModeInfo(I).ID
@@ -1165,7 +1165,7 @@ Public Class Device
             End If
 
             'Get Admins
-            ReDim MyAdmins(2)
+            ReDim MyAdmins(NumAdmins_Const - 1)
             For I = 0 To Core.AdminSettings.AdminInfo.Length - 1
                 If Core.AdminSettings.AdminInfo(I).RegistrationNumber = 1 Then
                     If DownloadAdmin Then
@@ -1197,7 +1197,7 @@ Public Class Device
             Next
             Core.AdminSettings.AdminInfo = MyAdmins
 
-            ReDim MyUsers(89)
+            ReDim MyUsers(NumUsers_Const - 1)
             For I = 0 To Core.UserSettings.UserInfo.Length - 1
                 MyUsers(I) = SourceDevice.UserSettings.UserInfo(I)
                 MyUsers(I).ID = Core.UserSettings.UserInfo(I).ID
@@ -1283,7 +1283,7 @@ Public Class Device
 
     Public ReadOnly Property Key() As String
         Get
-            Return "Device_" & Core.ID
+            Return Device_KeyPrefix & Core.ID
         End Get
     End Property
 

@@ -365,7 +365,7 @@ Public Class DeviceFrm
             Dim MyAdminSettings As AdminSettings = Core.MyDevice.AdminSettings
 
             'Retrieves the information from the settings
-            For i = 0 To 2
+            For i = 0 To NumAdmins_Const - 1
 
                 If MyAdminSettings.AdminInfo(i).RegistrationNumber = 1 Then
 
@@ -563,7 +563,7 @@ Public Class DeviceFrm
             End If
 
             'Checks to see if the IP ADDRESS is the default
-            If Temp = "0.0.0.0" Then
+            If Temp = DummyIP_Const Then
 
                 MsgBox("This is an invalid IP address")
                 DevIP_Text.Focus()
@@ -696,11 +696,9 @@ Public Class DeviceFrm
     '*******************************************************************************************************
     Private Function ValidPassword() As Boolean
 
-        Const MinPasswordLength_Const As Int32 = 6
+        If Password.Text.Length < MinPwdLength_Const Then
 
-        If Password.Text.Length < MinPasswordLength_Const Then
-
-            MsgBox("Password must be at least " & CType(MinPasswordLength_Const, String) & " characters long.")
+            MsgBox("Password must be at least " & CType(MinPwdLength_Const, String) & " characters long.")
             Password.Focus()
             Return False
 

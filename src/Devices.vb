@@ -59,7 +59,7 @@ Public Class Devices
                 AreaID = Ar.ID
             Else
                 SQL = "SELECT * FROM Device WHERE Area_ID IS NULL"
-                AreaID = -1
+                AreaID = DummyValue_Const
             End If
 
             'Return a dataadapter containing all devices. 
@@ -94,26 +94,26 @@ Public Class Devices
                     TempString = CStr(r(5))
                     ' A stored midnight string and a null column both load as the same 12:00:00 AM
                     ' value.
-                    If TempString = "12:00:00 AM" Then
-                        MyLastUpdate = "12:00:00 AM"
+                    If TempString = InitialDate_Const Then
+                        MyLastUpdate = InitialDate_Const
                     Else
                         MyLastUpdate = Date.Parse(TempString)
                     End If
 
                 Else
-                    MyLastUpdate = "12:00:00 AM"
+                    MyLastUpdate = InitialDate_Const
                 End If
 
                 If r(6) IsNot System.DBNull.Value Then
                     TempString = CStr(r(6))
-                    If TempString = "12:00:00 AM" Then
-                        MyLastComm = "12:00:00 AM"
+                    If TempString = InitialDate_Const Then
+                        MyLastComm = InitialDate_Const
                     Else
                         MyLastComm = Date.Parse(TempString)
                     End If
 
                 Else
-                    MyLastComm = "12:00:00 AM"
+                    MyLastComm = InitialDate_Const
                 End If
 
 

@@ -29,7 +29,7 @@ Public Class LoginModeSettings : Implements IDisposable
     ''' </summary>
     Sub New()
         ' An upper bound of 29 gives 30 elements, indexes 0 to 29, for login modes 1 to 30.
-        ReDim Core.LoginModeInfo(29)
+        ReDim Core.LoginModeInfo(NumLoginModes_Const - 1)
     End Sub
 
     ''' <summary>
@@ -65,7 +65,7 @@ Public Class LoginModeSettings : Implements IDisposable
                 DeviceIDValue = CInt(ParentArea.ID)
                 ' An ID of -1 leaves out the Device_ID column, so the rows are keyed by Area_ID
                 ' alone.
-                If Parent.ID <> -1 Then
+                If Parent.ID <> DummyValue_Const Then
 
                     ' The leading ", " lets these pieces be spliced into the column and value
                     ' lists of the INSERT; the SELECT strips those two characters off again.
@@ -84,7 +84,7 @@ Public Class LoginModeSettings : Implements IDisposable
             End If
 
             ' Populate the elements
-            For i = 1 To 30
+            For i = 1 To NumLoginModes_Const
                 ' Each run of this constructor inserts one row per mode with sign authority 1,
                 ' e.g. "INSERT into LoginMode (LoginMode_Number, Sign_Authority_Level, Area_ID,
                 ' Device_ID) VALUES (3, 1, 7, 12)".
@@ -93,7 +93,7 @@ Public Class LoginModeSettings : Implements IDisposable
                                             DeviceIDField & _
                                             DeviceIDWhere & _
                                             ") VALUES (" & i & ", " & _
-                                            1 & ", " & _
+                                            SignAuthorityEnum.SA_Sign1 & ", " & _
                                             DeviceIDValue & _
                                             DeviceIDWhereValue & ")"
 
@@ -154,7 +154,7 @@ Public Class LoginModeSettings : Implements IDisposable
         Core.Parent = Parent
         ' The table must be named "LoginModeData" and have the column order that
         ' CreateLoginModeArray reads by position.
-        CreateLoginModeArray(MyDataSet.Tables("LoginModeData"))
+        CreateLoginModeArray(MyDataSet.Tables(LoginModeDataTable_Const))
 
     End Sub
 
@@ -206,7 +206,7 @@ Public Class LoginModeSettings : Implements IDisposable
                         cmd.ExecuteNonQuery()
 
                         ' Create a record of the writing of the record
-                        log = "Record Saved: " & _
+                        log = RecordSaved_Const & _
                               "(Login Mode " & _
                               .LoginMode & _
                               ") Sign record: " & _
@@ -288,7 +288,7 @@ Public Class LoginModeSettings : Implements IDisposable
         ' The ReDim throws away earlier data. If there are fewer than 30 rows, the trailing
         ' elements keep default values. More than 30 rows raise an IndexOutOfRangeException at
         ' index 30.
-        ReDim Core.LoginModeInfo(29)
+        ReDim Core.LoginModeInfo(NumLoginModes_Const - 1)
 
         Dim ArrayIndex As Integer
         For Each R As DataRow In LoginModeTable.Rows

@@ -34,7 +34,7 @@ Partial Public Class MainFrm
                     ' Area nodes are recognised by their "Area_" tag prefix. For an area, changing
                     ' the password is offered only when the area holds at least one device. Any
                     ' other node always enables it.
-                    If Core.SelectedNode.Tag.StartsWith("Area_") Then
+                    If Core.SelectedNode.Tag.StartsWith(Area_KeyPrefix) Then
                         If CfgMgr.Areas(CStr(Core.SelectedNode.Tag)).Devices.Count > 0 Then
                             Password_Btn.Enabled = True
                         Else
@@ -398,10 +398,8 @@ Partial Public Class MainFrm
                         MyNode = New TreeNode
                         MyNode.Tag = MyKey
                         MyNode.Text = MyDevice.Name
-                        ' Image 0 is the device icon. Area nodes use 1 when unselected and 2 when
-                        ' selected.
-                        MyNode.ImageIndex = 0
-                        MyNode.SelectedImageIndex = 0
+                        MyNode.ImageIndex = DeviceImageIndex_Const
+                        MyNode.SelectedImageIndex = DeviceImageIndex_Const
                         Dim X As TreeNode = FetchNode(DevicesTag_Const)
                         X.Nodes.Add(MyNode)
                         ' Selecting the new node raises AfterSelect, so its panels are shown right
@@ -419,8 +417,8 @@ Partial Public Class MainFrm
                         MyNode = New TreeNode
                         MyNode.Tag = MyKey
                         MyNode.Text = MyDevice.Name
-                        MyNode.ImageIndex = 0
-                        MyNode.SelectedImageIndex = 0
+                        MyNode.ImageIndex = DeviceImageIndex_Const
+                        MyNode.SelectedImageIndex = DeviceImageIndex_Const
                         ' A device that does not match its area is drawn red. MouseMove relies on
                         ' this colour to show the device tooltip.
                         If Not DeviceCheckEqual(MyArea, MyDevice) Then MyNode.ForeColor = Color.FromName(DeviceDifferent_Const)
@@ -536,8 +534,8 @@ Partial Public Class MainFrm
                 MyNode = New TreeNode
                 MyNode.Tag = Key
                 MyNode.Text = MyAreaFrm.AreaName
-                MyNode.ImageIndex = 1
-                MyNode.SelectedImageIndex = 2
+                MyNode.ImageIndex = AreaImageIndex_Const
+                MyNode.SelectedImageIndex = AreaSelectedImageIndex_Const
                 Main_Tree.Nodes.Add(MyNode)
                 Main_Tree.SelectedNode = MyNode
             End If

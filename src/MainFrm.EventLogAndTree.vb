@@ -86,7 +86,7 @@ Partial Public Class MainFrm
         Dim NewEntry As String
         ' Write event to eventlog if it is not a routine event
         If LogEntry AndAlso (EventType <> CfgMan.EventTypeEnum.ETe_Information Or _
-            Msg.StartsWith("Record Saved: ")) AndAlso (DevName <> "" Or SourceArea <> "") Then
+            Msg.StartsWith(RecordSaved_Const)) AndAlso (DevName <> "" Or SourceArea <> "") Then
             ' The event log text looks like "DEVICE: D1, AREA: A1, SYSTEM USER: bob, EVENT: text".
             ' InitEventList splits it on commas, so a comma inside a value cuts off the rest of
             ' that value when it is read back.
@@ -107,7 +107,7 @@ Partial Public Class MainFrm
             WriteEventLogEntry(NewEntry, EventType)
         End If
         ' Saved-record messages go only to the event log and are never shown in the list.
-        If Not Msg.StartsWith("Record Saved: ") Then
+        If Not Msg.StartsWith(RecordSaved_Const) Then
             Dim MsgItem As New ListViewItem
             If LogEntry Then
                 MsgItem.Text = CStr(Now)
@@ -337,8 +337,8 @@ Partial Public Class MainFrm
                 ' tagged with their Key. This is how the two kinds are told apart.
                 .Tag = UserTag_Const
                 .Text = "System Users"
-                .ImageIndex = 3
-                .SelectedImageIndex = 3
+                .ImageIndex = UsersImageIndex_Const
+                .SelectedImageIndex = UsersImageIndex_Const
             End With
             Main_Tree.Nodes.Add(tnode)
         End If
@@ -347,8 +347,8 @@ Partial Public Class MainFrm
         With tnode
             .Tag = DevicesTag_Const
             .Text = "Standalone Devices"
-            .ImageIndex = 5
-            .SelectedImageIndex = 6
+            .ImageIndex = ClosedImageIndex_Const
+            .SelectedImageIndex = OpenImageIndex_Const
         End With
         Main_Tree.Nodes.Add(tnode)
 
@@ -364,8 +364,8 @@ Partial Public Class MainFrm
             With tnode
                 .Tag = SampleDevice.Key
                 .Text = SampleDevice.Name
-                .ImageIndex = 0
-                .SelectedImageIndex = 0
+                .ImageIndex = DeviceImageIndex_Const
+                .SelectedImageIndex = DeviceImageIndex_Const
             End With
             With Main_Tree
                 .Nodes(Idx).Nodes.Add(tnode)
@@ -383,8 +383,8 @@ Partial Public Class MainFrm
             With tnode
                 .Tag = AnArea.Key
                 .Text = AnArea.Name
-                .ImageIndex = 1
-                .SelectedImageIndex = 2
+                .ImageIndex = AreaImageIndex_Const
+                .SelectedImageIndex = AreaSelectedImageIndex_Const
             End With
             ' Area nodes are root nodes added after the folders, and each one holds that area's
             ' devices.
@@ -404,8 +404,8 @@ Partial Public Class MainFrm
                 With DevNode
                     .Tag = myDevice.Key
                     .Text = myDevice.Name
-                    .ImageIndex = 0
-                    .SelectedImageIndex = 0
+                    .ImageIndex = DeviceImageIndex_Const
+                    .SelectedImageIndex = DeviceImageIndex_Const
                 End With
                 'If the current user is set, device settings do differ from area, show
                 'in red

@@ -33,7 +33,7 @@ Partial Public Class MainFrm
                     ListItem = New ListViewItem
                     ListItem.Text = UserForm.Username
                     ListItem.Tag = MyPassword
-                    ListItem.ImageIndex = 4 'user
+                    ListItem.ImageIndex = UserImageIndex_Const
                     AppUser_List.Items.Add(ListItem)
                 End If
 
@@ -155,7 +155,7 @@ Partial Public Class MainFrm
                         Else
                             ListItem.Tag = ""
                         End If
-                        ListItem.ImageIndex = 4 'user
+                        ListItem.ImageIndex = UserImageIndex_Const
                         AppUser_List.Items.Add(ListItem)
                     End If
                 Loop
@@ -208,9 +208,9 @@ Partial Public Class MainFrm
                 Idx = ItemTag.IndexOf("_") + 1
                 ItemTag = ItemTag.Substring(0, Idx)
                 Select Case ItemTag
-                    Case "Area_"
+                    Case Area_KeyPrefix
                         NodeType = NodeTypeEnum.NTe_Area
-                    Case "Device_"
+                    Case Device_KeyPrefix
                         If Node.Parent.Tag = DevicesTag_Const Then
                             NodeType = NodeTypeEnum.NTe_StandaloneDevice
                         Else
@@ -624,7 +624,7 @@ Partial Public Class MainFrm
 
             'Get Admin Settings from Screen
             AdminSetting = MyDevice.AdminSettings
-            ReDim MyAdminData(2) 'Change this to something else if other lengths are needed. 
+            ReDim MyAdminData(NumAdmins_Const - 1)
             For X = 0 To AdminSetting.AdminInfo.Length - 1
                 For Each ListItem In Admin_List.Items
                     If AdminSetting.AdminInfo(X).RegistrationNumber = CType(ListItem.Text, Double) Then
@@ -638,7 +638,7 @@ Partial Public Class MainFrm
 
             'Get User Settings
             UserSetting = MyDevice.UserSettings
-            ReDim MyUserData(NumUsers_Const - 1) 'Change this to something else if other lengths are needed.
+            ReDim MyUserData(NumUsers_Const - 1)
 
             For X = 0 To UserSetting.UserInfo.Length - 1
                 For Each ListItem In User_List.Items

@@ -36,7 +36,7 @@ Partial Public Class MainFrm
                 ' Three admin slots, indexes 0 to 2. Each entry goes into the slot of the same
                 ' index as the master's existing entry, so the master may hold at most three
                 ' admins.
-                ReDim TempAdminSettings(2)
+                ReDim TempAdminSettings(NumAdmins_Const - 1)
                 ' Entries are matched to list rows by registration number, not by row position. A
                 ' master entry with no matching row leaves its slot at the default value.
                 For AdminLoop = 0 To .AdminInfo.Length - 1
@@ -106,7 +106,7 @@ Partial Public Class MainFrm
             .UserID = MyListItem.SubItems(3).Text
             .Password = MyListItem.SubItems(4).Text
             ' Only the exact text "True" sets the flag. "true" or "TRUE" read as False.
-            If MyListItem.SubItems(5).Text = "True" Then
+            If MyListItem.SubItems(5).Text = TrueStr_Const Then
                 .ResetPassword = True
             Else
                 .ResetPassword = False
@@ -132,7 +132,7 @@ Partial Public Class MainFrm
             .LoginMethod = TextToLoginMethodEnum(UCase(MyListItem.SubItems(1).Text))
             .UserName = MyListItem.SubItems(2).Text
             .UserID = MyListItem.SubItems(3).Text
-            If MyListItem.SubItems(4).Text = "True" Then
+            If MyListItem.SubItems(4).Text = TrueStr_Const Then
                 .ResetPassword = True
             Else
                 .ResetPassword = False
@@ -422,12 +422,12 @@ Partial Public Class MainFrm
                 MyArea = MainMod.CfgMgr.Areas.Item(CStr(Core.SelectedNode.Tag))
                 ' CDate of a time-only string gives midnight on 1 January of year 1, the default
                 ' Date value. A time equal to it means never downloaded and is shown blank.
-                If MyArea.LastDownloadTime <> CDate("12:00:00 AM") Then
+                If MyArea.LastDownloadTime <> CDate(InitialDate_Const) Then
                     DownloadTime_Label.Text = CStr(MyArea.LastDownloadTime)
                 Else
                     DownloadTime_Label.Text = ""
                 End If
-                If MyArea.LastSaveTime <> CDate("12:00:00 AM") Then
+                If MyArea.LastSaveTime <> CDate(InitialDate_Const) Then
                     SaveTime_Label.Text = CStr(MyArea.LastSaveTime)
                 Else
                     SaveTime_Label.Text = ""
@@ -441,12 +441,12 @@ Partial Public Class MainFrm
                     MyArea = MainMod.CfgMgr.Areas.Item(CStr(Core.SelectedNode.Parent.Tag))
                     MyDevice = MyArea.Devices(CStr(Core.SelectedNode.Tag))
                 End If
-                If MyDevice.LastDownloadTime <> CDate("12:00:00 AM") Then
+                If MyDevice.LastDownloadTime <> CDate(InitialDate_Const) Then
                     DownloadTime_Label.Text = CStr(MyDevice.LastDownloadTime)
                 Else
                     DownloadTime_Label.Text = ""
                 End If
-                If MyDevice.LastSaveTime <> CDate("12:00:00 AM") Then
+                If MyDevice.LastSaveTime <> CDate(InitialDate_Const) Then
                     SaveTime_Label.Text = CStr(MyDevice.LastSaveTime)
                 Else
                     SaveTime_Label.Text = ""

@@ -65,7 +65,7 @@ Public Class ProgressFrm
             Me.ProgressBar.Increment(CInt(StepSize))
 
             ' Blank and "Record Saved: " messages keep the previous status.
-            If Not Message.Trim = "" And Not Message.StartsWith("Record Saved: ") Then
+            If Not Message.Trim = "" And Not Message.StartsWith(RecordSaved_Const) Then
                 Me.Status_Label.Text = Message
             End If
             ' The action runs on the UI thread, so this lets the bar and labels repaint between

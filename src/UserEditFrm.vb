@@ -34,13 +34,13 @@ Partial Public Class UserEditFrm
                     ' The flag is stored in the row as the text "True" or "False". Any other text
                     ' there is overwritten and counts as a change.
                     If ResetPassword_CB.Checked = True Then
-                        If .SubItems(4).Text <> "True" Then
-                            .SubItems(4).Text = "True"
+                        If .SubItems(4).Text <> TrueStr_Const Then
+                            .SubItems(4).Text = TrueStr_Const
                             Core.UpdateRec = True
                         End If
                     Else
-                        If .SubItems(4).Text <> "False" Then
-                            .SubItems(4).Text = "False"
+                        If .SubItems(4).Text <> FalseStr_Const Then
+                            .SubItems(4).Text = FalseStr_Const
                             Core.UpdateRec = True
                         End If
                     End If
@@ -114,7 +114,7 @@ Partial Public Class UserEditFrm
                 UserName.Text = .SubItems(2).Text         'User name
                 UserID.Text = .SubItems(3).Text           'User ID
                 ' Only the exact text "True" ticks the box. Any other value leaves it unticked.
-                If .SubItems(4).Text = "True" Then        'Password reset
+                If .SubItems(4).Text = TrueStr_Const Then        'Password reset
                     ResetPassword_CB.Checked = True
                 End If
                 PasswordExpireCombo.Text = .SubItems(5).Text 'Password expire

@@ -11,7 +11,7 @@ Public Class UserSettings
     Private Core As Core_Struct
 
     Public Sub New()
-        ReDim Core.UserInfo(89)
+        ReDim Core.UserInfo(NumUsers_Const - 1)
     End Sub
 
 
@@ -35,7 +35,7 @@ Public Class UserSettings
                 IDNo = CurrentArea.ID
                 ' Under an area, the device filter is added only when the device ID is not -1.
                 ' Otherwise every record is keyed by area alone.
-                If Parent.ID <> -1 Then
+                If Parent.ID <> DummyValue_Const Then
                     Condition = " AND Device_ID = " & Parent.ID
                 End If
             Else
@@ -57,17 +57,16 @@ Public Class UserSettings
             LoginModeReader.Close()
 
             ' Create the user records
-            Const UserGroupID As Integer = 1
             Dim Insert As String
             Dim Condition2 As String
             If Condition IsNot Nothing Then
                 Condition = ", Device_ID"
                 Condition2 = ", " & Parent.ID
             End If
-            For I As Integer = 1 To 90
+            For I As Integer = 1 To NumUsers_Const
                 ' Registration numbers run 1 to 90, with user group 1 and calibration setting 1
                 ' for each record.
-                Insert = "INSERT into [User] (Registration_Number, " & ParentName & Condition & ", User_Group_ID, CalibrationSetting, LoginMode_ID) VALUES (" & I & ", " & IDNo & Condition2 & ", " & UserGroupID & ", " & 1 & ", " & LoginModeID & ")"
+                Insert = "INSERT into [User] (Registration_Number, " & ParentName & Condition & ", User_Group_ID, CalibrationSetting, LoginMode_ID) VALUES (" & I & ", " & IDNo & Condition2 & ", " & UserGroup_Const & ", " & CfgMan.UseNotEnum.UNe_Not & ", " & LoginModeID & ")"
                 LoginModeCmd.CommandText = Insert
                 LoginModeCmd.ExecuteNonQuery()
             Next
@@ -92,7 +91,7 @@ Public Class UserSettings
                                        "LoginMode.LoginMode_Number, User.Pending_Download " & _
                                        "FROM [User] INNER JOIN LoginMode ON " & _
                                        "User.LoginMode_ID = LoginMode.LoginMode_ID " & _
-                                       "WHERE User.User_Group_ID = " & UserGroupID & " AND " & UserParentName & " = " & IDNo & PrefixedCondition
+                                       "WHERE User.User_Group_ID = " & UserGroup_Const & " AND " & UserParentName & " = " & IDNo & PrefixedCondition
             sqlSelect = sqlSelect & " ORDER BY User.Registration_Number"
             MyAdapter = New OleDbDataAdapter(sqlSelect, MainMod.CfgMgr.Connection)
             MyDataSet = New DataSet
@@ -119,7 +118,7 @@ Public Class UserSettings
     ''' </summary>
     Public Sub Load(ByVal MyDataSet As DataSet, ByVal Parent As Device)
         Core.Parent = Parent
-        CreateUserArray(MyDataSet.Tables("UserData"))
+        CreateUserArray(MyDataSet.Tables(UserDataTable_Const))
     End Sub
 
     Public Sub Save()
@@ -135,7 +134,7 @@ Public Class UserSettings
                 Dim ParentArea As Area = Parent.Parent
                 DeviceID = ParentArea.ID
                 ' As in the constructor, a device of an area has login modes of its own.
-                If Parent.ID <> -1 Then Condition = " AND Device_ID = ?"
+                If Parent.ID <> DummyValue_Const Then Condition = " AND Device_ID = ?"
             Else
                 LoginType = "Device_ID"
                 DeviceID = Parent.ID
@@ -185,7 +184,7 @@ Public Class UserSettings
                     ' carries none over.
                     CmdSave.Parameters.Clear()
 
-                    Dim Msg As String = "Record Saved: (User " & User.RegistrationNumber & ")" & _
+                    Dim Msg As String = RecordSaved_Const & "(User " & User.RegistrationNumber & ")" & _
                         " Login Method: " & CfgMan.LoginMethodEnumToText(User.LoginMethod) & _
                         ", User name: " & User.UserName & ", User ID: " & User.UserID & _
                         ", Password Expire: " & CfgMan.PasswordExpireEnumToText(User.PasswordExpire) & _
@@ -222,7 +221,7 @@ Public Class UserSettings
     Private Sub CreateUserArray(ByVal UserTable As DataTable)
         ' Always 90 slots (0 to 89). More than 90 rows overflows the array. Fewer rows leave the
         ' trailing slots at their default values.
-        ReDim Core.UserInfo(89)
+        ReDim Core.UserInfo(NumUsers_Const - 1)
         ' Process the returned data
         Dim Count As Integer
         For Each MyRow As DataRow In UserTable.Rows
