@@ -62,10 +62,7 @@ Public Class AdminEditFrm
             UserID_Text.Text = Core.MyListItem.SubItems(3).Text
 
             'convert from base64 to text
-            Dim UTF8 As System.Text.Encoding = System.Text.Encoding.UTF8
-            Dim ResultAsciiString As String = UTF8.GetString(Convert.FromBase64String(Core.MyListItem.SubItems(4).Text))
-
-            Password_Text.Text = ResultAsciiString
+            Password_Text.Text = System.Text.Encoding.UTF8.GetString(Convert.FromBase64String(Core.MyListItem.SubItems(4).Text))
 
             If Core.MyListItem.SubItems(5).Text = TrueStr_Const Then
                 ResetPassword_CB.Checked = True

@@ -138,8 +138,7 @@ Public Class AdminSettings
 
         Dim i As Integer
         For Each Row As DataRow In AdminTable.Rows
-            Dim x As Integer = i
-            With Core.AdminInfo(x)
+            With Core.AdminInfo(i)
                 If Not Row.Item(0) Is System.DBNull.Value Then .ID = Row.Item(0)
                 If Not Row.Item(2) Is System.DBNull.Value Then .RegistrationNumber = Row.Item(2)
                 If Not Row.Item(3) Is System.DBNull.Value Then .UserID = Row.Item(3)

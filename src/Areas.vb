@@ -327,7 +327,6 @@ Public Class BatchSettings
         Core.Parent = Nothing
     End Sub
     Private Sub CreateBatch(ByVal BatchTable As System.Data.DataTable)
-        Core.Parent = Parent
         ' With no rows, every field keeps its current value. ID stays 0, so a later Save updates
         ' BatchSetting_ID = 0.
         If BatchTable.Rows.Count > 0 Then

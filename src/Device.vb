@@ -383,8 +383,7 @@ Public Class Device
 
             NetStream.Read(bytes, 0, CInt(tcpClient.ReceiveBufferSize))
             WelcomeStr = System.Text.Encoding.ASCII.GetString(bytes)
-            Result = ""
-            Result = (MainMod.TrimNulls(WelcomeStr.Replace(vbCrLf, "")))
+            Result = MainMod.TrimNulls(WelcomeStr.Replace(vbCrLf, ""))
 
             'Determine LoginFunction
             If LoginFunction = LoginFunctionEnum.LFe_Setting Then

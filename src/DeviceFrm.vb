@@ -331,12 +331,12 @@ Public Class DeviceFrm
         Panel2.Top = Panel1.Top
         Panel3.Top = Panel1.Top
 
-        DevPort_Text.Text = CType(34260, String)
+        DevPort_Text.Text = "34260"
 
         Try
 
             'Sets the default registration number to 1
-            RegistrationNbr.Text = CType(1, String)
+            RegistrationNbr.Text = "1"
 
             'Checks to see if the form is displaying an existing device
             If Core.MyDevice Is Nothing Then
@@ -531,14 +531,12 @@ Public Class DeviceFrm
     Private Function ValidIP() As Boolean
 
         Dim Temp As String
-        Dim Parse As String
         Dim Holder() As String
         Dim i As Int16
         Dim Pattern As String
 
         'Gets and trims the IPAddress
         Temp = DevIP_Text.Text.Trim
-        Parse = Temp
 
         If Temp = "" Then
 
@@ -572,7 +570,7 @@ Public Class DeviceFrm
             End If
 
             'Parses the IP address
-            Holder = Parse.Split(CType(".", Char))
+            Holder = Temp.Split("."c)
 
             'Verifies the numbers on the ip address are within the correct range
             For i = 0 To 3
@@ -631,7 +629,7 @@ Public Class DeviceFrm
 
         ElseIf CType(DevPort_Text.Text.Trim, Double) < 0 Or CType(DevPort_Text.Text.Trim, Double) > MaxPort_Const Then
 
-            MsgBox("Port must be between 0 and " & CType(MaxPort_Const, String) & ".")
+            MsgBox("Port must be between 0 and " & MaxPort_Const & ".")
             DevPort_Text.Focus()
             Return False
 
@@ -698,7 +696,7 @@ Public Class DeviceFrm
 
         If Password.Text.Length < MinPwdLength_Const Then
 
-            MsgBox("Password must be at least " & CType(MinPwdLength_Const, String) & " characters long.")
+            MsgBox("Password must be at least " & MinPwdLength_Const & " characters long.")
             Password.Focus()
             Return False
 

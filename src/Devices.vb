@@ -143,11 +143,7 @@ Public Class Devices
     ''' </summary>
     Public Function Add(ByVal Name As String, ByVal IPAddress As String, ByVal Port As Long, ByVal Admin1 As CfgMan.AdminData) As String
 
-        Dim MyKey As String
-
-        MyKey = WriteDeviceSettings(Name, IPAddress, Port, Admin1)
-
-        Return MyKey
+        Return WriteDeviceSettings(Name, IPAddress, Port, Admin1)
 
     End Function
 

@@ -195,7 +195,6 @@ Partial Public Class MainFrm
         Dim MyArea As Area
         Dim Areas As Areas
         Dim Devices As Devices
-        Dim DistinceDevices As Boolean = False
 
         Try
             Select Case GetNodeType(Nothing)

@@ -112,7 +112,7 @@ Partial Public Class MainFrm
             If LogEntry Then
                 MsgItem.Text = CStr(Now)
             Else
-                MsgItem.Text = CStr(DateTime)
+                MsgItem.Text = DateTime
             End If
 
             ' Extra columns
@@ -122,15 +122,15 @@ Partial Public Class MainFrm
                 ' exist.
                 Dim OtherCols(Msg_List.Columns.Count - 2) As ListViewItem.ListViewSubItem
                 OtherCols(0) = New ListViewItem.ListViewSubItem
-                OtherCols(0).Text = (DevName)
+                OtherCols(0).Text = DevName
                 If OtherCols.Length > 1 Then
                     OtherCols(1) = New ListViewItem.ListViewSubItem
-                    OtherCols(1).Text = CStr(SourceArea)
+                    OtherCols(1).Text = SourceArea
                     If OtherCols.Length > 2 Then
                         OtherCols(2) = New ListViewItem.ListViewSubItem
                         If LogEntry Then
                             If MainMod.CfgMgr.CurrentUser IsNot Nothing Then
-                                OtherCols(2).Text = CStr(MainMod.CfgMgr.CurrentUser.UserName)
+                                OtherCols(2).Text = MainMod.CfgMgr.CurrentUser.UserName
                             End If
                         Else
                             OtherCols(2).Text = User

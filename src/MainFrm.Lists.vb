@@ -6,8 +6,6 @@ Partial Public Class MainFrm
     Inherits System.Windows.Forms.Form
 
     Private Sub AddUser()
-        Dim ErrMsg As String
-        Dim SQLCmd As String
         Dim InsertCmd As String
         Dim ListItem As ListViewItem
         Dim RtnVal As Integer
@@ -50,8 +48,6 @@ Partial Public Class MainFrm
     End Sub
 
     Private Sub EditUser()
-        Dim ErrMsg As String
-        Dim SQLCmd As String
         Dim InsertCmd As String
         Dim RtnVal As Integer
         Dim MyPassword As String
@@ -99,10 +95,8 @@ Partial Public Class MainFrm
     End Sub
 
     Private Sub RemoveUser()
-        Dim UserForm As AppUserFrm
         Dim RtnVal As MsgBoxResult
         Dim UpdateCmd As String
-        Dim ErrMsg As String
         Dim RtnCount As Integer
         Dim UserName As String
 
@@ -373,8 +367,6 @@ Partial Public Class MainFrm
         Dim MyDevice As Device
         Dim MyDevices As Devices
         Dim CurrentPassword As String
-        Dim SubItem As ListViewItem.ListViewSubItem
-        Dim Idx As Integer
         Dim MyArea As Area
         Dim MyAreas As Areas
 
@@ -428,7 +420,6 @@ Partial Public Class MainFrm
 
                     ListItem.SubItems.Add(CStr(MyAdmin.ResetPassword))
                     ListItem.SubItems.Add(CfgMan.PasswordExpireEnumToText(MyAdmin.PasswordExpire))
-                    SubItem = New ListViewItem.ListViewSubItem
                     Select Case MyAdmin.PendingDownload
                         Case True
                             ListItem.SubItems.Add(DownloadPendingText_Const)

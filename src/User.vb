@@ -47,7 +47,6 @@ Public Class User
                         Throw New Exception("Invalid Login.")
                     Else
                         If DR.Item(1) IsNot DBNull.Value Then
-                            Dim Expire As String = CType(DR.Item(1), String)
                             If Not CType(DR.Item(1), String) = LoginP Then
                                 Throw New Exception("Invalid Login.")
                             End If

@@ -225,19 +225,18 @@ Public Class UserSettings
         ' Process the returned data
         Dim Count As Integer
         For Each MyRow As DataRow In UserTable.Rows
-            Dim Index As Integer = Count
             ' Columns are read by position, so any table passed in must keep the column order of
             ' the SELECT in the constructor.
-            If MyRow.Item(0) IsNot DBNull.Value Then Core.UserInfo(Index).ID = MyRow.Item(0)
-            If MyRow.Item(1) IsNot DBNull.Value Then Core.UserInfo(Index).RegistrationNumber = MyRow.Item(1)
-            If MyRow.Item(2) IsNot DBNull.Value Then Core.UserInfo(Index).UserID = MyRow.Item(2)
-            If MyRow.Item(3) IsNot DBNull.Value Then Core.UserInfo(Index).UserName = MyRow.Item(3)
-            If MyRow.Item(4) IsNot DBNull.Value Then Core.UserInfo(Index).ResetPassword = MyRow.Item(4)
-            If MyRow.Item(5) IsNot DBNull.Value Then Core.UserInfo(Index).PasswordExpire = MyRow.Item(5)
-            If MyRow.Item(6) IsNot DBNull.Value Then Core.UserInfo(Index).LoginMethod = MyRow.Item(6)
-            If MyRow.Item(7) IsNot DBNull.Value Then Core.UserInfo(Index).CalibrationSetting = MyRow.Item(7)
-            If MyRow.Item(8) IsNot DBNull.Value Then Core.UserInfo(Index).LoginMode = MyRow.Item(8)
-            If MyRow.Item(9) IsNot DBNull.Value Then Core.UserInfo(Index).PendingDownload = MyRow.Item(9)
+            If MyRow.Item(0) IsNot DBNull.Value Then Core.UserInfo(Count).ID = MyRow.Item(0)
+            If MyRow.Item(1) IsNot DBNull.Value Then Core.UserInfo(Count).RegistrationNumber = MyRow.Item(1)
+            If MyRow.Item(2) IsNot DBNull.Value Then Core.UserInfo(Count).UserID = MyRow.Item(2)
+            If MyRow.Item(3) IsNot DBNull.Value Then Core.UserInfo(Count).UserName = MyRow.Item(3)
+            If MyRow.Item(4) IsNot DBNull.Value Then Core.UserInfo(Count).ResetPassword = MyRow.Item(4)
+            If MyRow.Item(5) IsNot DBNull.Value Then Core.UserInfo(Count).PasswordExpire = MyRow.Item(5)
+            If MyRow.Item(6) IsNot DBNull.Value Then Core.UserInfo(Count).LoginMethod = MyRow.Item(6)
+            If MyRow.Item(7) IsNot DBNull.Value Then Core.UserInfo(Count).CalibrationSetting = MyRow.Item(7)
+            If MyRow.Item(8) IsNot DBNull.Value Then Core.UserInfo(Count).LoginMode = MyRow.Item(8)
+            If MyRow.Item(9) IsNot DBNull.Value Then Core.UserInfo(Count).PendingDownload = MyRow.Item(9)
             Count = Count + 1
         Next
     End Sub
