@@ -84,7 +84,7 @@ Public Class AppUserFrm
         End Try
     End Sub
 
-    Private Sub EditAppUserFrm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub AppUserFrm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
 
             If Core.Username = "" Then

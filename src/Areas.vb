@@ -97,7 +97,7 @@ Public Class Areas
     ''' </summary>
     Public Function Add(ByVal Name As String) As String
         Dim MyCommand As OleDbCommand
-        Dim MyCmd As OleDbDataReader
+        Dim MyReader As OleDbDataReader
         Try
             MyCommand = MainMod.CfgMgr.CreateCmd
             Dim SQL As String
@@ -112,11 +112,11 @@ Public Class Areas
             ' nothing else inserts between the two statements.
             SQL = "SELECT MAX(Area_ID) FROM Area"
             MyCommand.CommandText = SQL
-            MyCmd = MyCommand.ExecuteReader
-            MyCmd.Read()
+            MyReader = MyCommand.ExecuteReader
+            MyReader.Read()
             Dim NewID As Long
-            NewID = CLng(MyCmd.Item(0))
-            MyCmd.Close()
+            NewID = CLng(MyReader.Item(0))
+            MyReader.Close()
             Dim NewArea As New Area(NewID, Name, MainMod.CfgMgr)
             Dictionary.Add(NewArea.Key, NewArea)
             Return NewArea.Key
@@ -126,8 +126,8 @@ Public Class Areas
             If Not MyCommand Is Nothing Then
                 MyCommand.Dispose()
             End If
-            If Not MyCmd Is Nothing Then
-                MyCmd.Close()
+            If Not MyReader Is Nothing Then
+                MyReader.Close()
             End If
         End Try
     End Function
@@ -138,31 +138,31 @@ Public Class Areas
     Public Sub Remove(ByVal Key As String)
         Dim MyCommand As New OleDbCommand
         Try
-            Dim Pntr As Area
-            Pntr = Me(Key)
+            Dim MyArea As Area
+            MyArea = Me(Key)
             MyCommand.Connection = MainMod.CfgMgr.Connection
             Dim SQL As String
-            If Not Pntr Is Nothing Then
+            If Not MyArea Is Nothing Then
                 ' Rows carrying the Area_ID are removed before the Area row itself. There is no
                 ' transaction, so a failure part-way leaves earlier deletes done and the entry
                 ' still in the collection.
-                SQL = "DELETE * FROM [User] WHERE Area_ID = " & CStr(Pntr.ID) & ";"
+                SQL = "DELETE * FROM [User] WHERE Area_ID = " & CStr(MyArea.ID) & ";"
                 MyCommand.CommandText = SQL
                 MyCommand.ExecuteNonQuery()
-                SQL = "DELETE * FROM LoginMode WHERE Area_ID = " & CStr(Pntr.ID) & ";"
+                SQL = "DELETE * FROM LoginMode WHERE Area_ID = " & CStr(MyArea.ID) & ";"
                 MyCommand.CommandText = SQL
                 MyCommand.ExecuteNonQuery()
-                SQL = "DELETE * FROM BatchSetting WHERE Area_ID = " & CStr(Pntr.ID) & ";"
+                SQL = "DELETE * FROM BatchSetting WHERE Area_ID = " & CStr(MyArea.ID) & ";"
                 MyCommand.CommandText = SQL
                 MyCommand.ExecuteNonQuery()
-                SQL = "DELETE * FROM Device WHERE Area_ID = " & CStr(Pntr.ID) & ";"
+                SQL = "DELETE * FROM Device WHERE Area_ID = " & CStr(MyArea.ID) & ";"
                 MyCommand.CommandText = SQL
                 MyCommand.ExecuteNonQuery()
-                SQL = "DELETE * FROM Area WHERE Area_ID = " & CStr(Pntr.ID) & ";"
+                SQL = "DELETE * FROM Area WHERE Area_ID = " & CStr(MyArea.ID) & ";"
                 MyCommand.CommandText = SQL
                 MyCommand.ExecuteNonQuery()
                 ' The entry is disposed and dropped only after every delete has succeeded.
-                Pntr.Dispose()
+                MyArea.Dispose()
                 Dictionary.Remove(Key)
             End If
         Catch ex As Exception
@@ -174,11 +174,11 @@ Public Class Areas
         End Try
     End Sub
     Public Sub Dispose() Implements System.IDisposable.Dispose
-        Dim Pntr As Area
+        Dim MyArea As Area
         Dim Entry As System.Collections.DictionaryEntry
         For Each Entry In Dictionary
-            Pntr = CType(Entry.Value, Area)
-            Pntr.Dispose()
+            MyArea = CType(Entry.Value, Area)
+            MyArea.Dispose()
         Next
         Dictionary.Clear()
         Core.Parent = Nothing
@@ -227,43 +227,43 @@ Public Class BatchSettings
     ''' </summary>
     Public Sub New(ByVal Parent As Device)
         Dim MyDataSet As System.Data.DataSet
-        Dim NameMid As String
-        Dim NameEnd As String
-        Dim TempQuote As String
+        Dim ParentColumn As String
+        Dim DeviceColumn As String
+        Dim DeviceValue As String
         Dim ID As Integer
-        Dim SearchCriteria As String
+        Dim SQL As String
         Dim MyDataAdapter As OleDbDataAdapter
-        Dim CRec As OleDbCommand
+        Dim InsertCmd As OleDbCommand
         Try
             Core.Parent = Parent
             If TypeOf Parent.Parent Is Area Then
-                NameMid = "Area_ID"
+                ParentColumn = "Area_ID"
                 ' CInt throws OverflowException for an ID outside the Integer range.
                 ID = CInt(CType(Parent.Parent, Area).ID)
-                ' A device ID of -1 leaves NameEnd and TempQuote as Nothing, which add nothing to
-                ' the strings, so the row is keyed by Area_ID alone.
+                ' A device ID of -1 leaves DeviceColumn and DeviceValue as Nothing, which add nothing
+                ' to the strings, so the row is keyed by Area_ID alone.
                 If Parent.ID <> DummyValue_Const Then
-                    NameEnd = ", Device_ID"
-                    TempQuote = ", " & CStr(Parent.ID)
+                    DeviceColumn = ", Device_ID"
+                    DeviceValue = ", " & CStr(Parent.ID)
                 End If
             Else
-                NameMid = "Device_ID"
+                ParentColumn = "Device_ID"
                 ID = CInt(Parent.ID)
             End If
             ' New rows start with Auto_Logout 3 and Screen_Change_On_Logout 1. Other columns are
             ' left to the database.
-            SearchCriteria = "INSERT into BatchSetting (Auto_Logout, Screen_Change_On_Logout, " & NameMid & NameEnd & ") VALUES (" & CStr(CInt(CfgMan.AutoLogoutEnum.ALe_5min)) & ", " & CStr(CInt(CfgMan.OnOffEnum.OOe_Off)) & ", " & CStr(ID) & TempQuote & ")"
-            CRec = MainMod.CfgMgr.CreateCmd
-            CRec.CommandText = SearchCriteria
-            CRec.ExecuteNonQuery()
-            Dim SearchMid As String
-            If Not NameEnd Is Nothing Then
+            SQL = "INSERT into BatchSetting (Auto_Logout, Screen_Change_On_Logout, " & ParentColumn & DeviceColumn & ") VALUES (" & CStr(CInt(CfgMan.AutoLogoutEnum.ALe_5min)) & ", " & CStr(CInt(CfgMan.OnOffEnum.OOe_Off)) & ", " & CStr(ID) & DeviceValue & ")"
+            InsertCmd = MainMod.CfgMgr.CreateCmd
+            InsertCmd.CommandText = SQL
+            InsertCmd.ExecuteNonQuery()
+            Dim DeviceCondition As String
+            If Not DeviceColumn Is Nothing Then
                 ' Remove(0, 2) strips the leading ", " so the same pieces serve the WHERE clause.
-                SearchMid = " AND " & NameEnd.Remove(0, 2) & " = " & TempQuote.Remove(0, 2)
+                DeviceCondition = " AND " & DeviceColumn.Remove(0, 2) & " = " & DeviceValue.Remove(0, 2)
             End If
-            SearchCriteria = "SELECT * FROM BatchSetting WHERE " & NameMid & " = " & CStr(ID) & SearchMid
+            SQL = "SELECT * FROM BatchSetting WHERE " & ParentColumn & " = " & CStr(ID) & DeviceCondition
 
-            MyDataAdapter = New OleDbDataAdapter(SearchCriteria, MainMod.CfgMgr.Connection)
+            MyDataAdapter = New OleDbDataAdapter(SQL, MainMod.CfgMgr.Connection)
             MyDataSet = New System.Data.DataSet
             MyDataAdapter.Fill(MyDataSet)
             ' Only the first returned row is read, which need not be the one just inserted when
@@ -272,9 +272,9 @@ Public Class BatchSettings
         Catch ex As Exception
             Throw New System.Exception(ex.Message)
         Finally
-            If Not CRec Is Nothing Then
-                CRec.Dispose()
-                CRec = Nothing
+            If Not InsertCmd Is Nothing Then
+                InsertCmd.Dispose()
+                InsertCmd = Nothing
             End If
             If Not MyDataAdapter Is Nothing Then
                 MyDataAdapter.Dispose()

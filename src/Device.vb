@@ -313,7 +313,7 @@ Public Class Device
             End If
         End Try
     End Sub
-    Public Function ConnectivyTest() As String
+    Public Function ConnectivityTest() As String
         Dim NetStream As NetworkStream
         Dim tcpClient As TcpClient
         Try
@@ -582,7 +582,7 @@ Public Class Device
         End If
     End Sub
     Private Sub GetUserData(ByVal ELstr As String, ByVal EIstr As String, ByRef MyDevice As Device)
-        Dim DeviceCounter As Integer = 0
+        Dim UserCounter As Integer = 0
         'Remove EL? and EI? from string.
         ELstr = ELstr.Replace(vbCr, "")
         EIstr = EIstr.Replace(vbCr, "")
@@ -594,10 +594,10 @@ Public Class Device
             LstrAry(I) = LstrAry(I).Substring(2)
             ReturnedData = LstrAry(I).Split(New Char() {","})
             With MyDevice.UserSettings
-                ReDim Preserve .UserInfo(DeviceCounter)
+                ReDim Preserve .UserInfo(UserCounter)
             End With
-            Call FillUserData(MyDevice.UserSettings.UserInfo(DeviceCounter), ReturnedData, MyDevice.BatchSettings.UserIDUse)
-            DeviceCounter = DeviceCounter + 1
+            Call FillUserData(MyDevice.UserSettings.UserInfo(UserCounter), ReturnedData, MyDevice.BatchSettings.UserIDUse)
+            UserCounter = UserCounter + 1
         Next I
         'Set EI (calibration setting)
         For J As Integer = 0 To MyDevice.UserSettings.UserInfo.Length - 1
@@ -643,15 +643,15 @@ Public Class Device
         'Remove EK? from string.
         EKstr = EKstr.Replace(vbCr, "")
         Dim ReturnedData() As String = EKstr.Split(New Char() {vbLf})
-        Dim DeviceCounter As Integer = 0
+        Dim AdminCounter As Integer = 0
 
         For I As Integer = 1 To ReturnedData.Length - 3
             With MyDevice.AdminSettings
-                ReDim Preserve .AdminInfo(DeviceCounter)
+                ReDim Preserve .AdminInfo(AdminCounter)
             End With
             ReturnedData(I) = ReturnedData(I).Substring(2)
-            FillAdminData(MyDevice.AdminSettings.AdminInfo(DeviceCounter), ReturnedData(I).Split(New Char() {","}), MyDevice.BatchSettings.UserIDUse)
-            DeviceCounter = DeviceCounter + 1
+            FillAdminData(MyDevice.AdminSettings.AdminInfo(AdminCounter), ReturnedData(I).Split(New Char() {","}), MyDevice.BatchSettings.UserIDUse)
+            AdminCounter = AdminCounter + 1
         Next I
     End Sub
     Private Sub FillAdminData(ByRef MyAdminData As AdminData, ByVal EKstr() As String _
@@ -678,7 +678,7 @@ Public Class Device
     End Sub
     Private Sub GetModeData(ByVal BWstr As String, ByVal BKstr As String, ByVal BMstr As String _
         , ByVal BFstr As String, ByRef MyDevice As Device)
-        Dim DeviceCounter As Integer = 0
+        Dim ModeCounter As Integer = 0
         'Remove BW?, BK?, BM?, BF?  from string.
         BWstr = BWstr.Replace(vbCr, "")
         BKstr = BKstr.Replace(vbCr, "")
@@ -698,14 +698,14 @@ Public Class Device
                 BMstrAry(I) = BMstrAry(I).Substring(2)
                 BFstrAry(I) = BFstrAry(I).Substring(2)
                 With MyDevice.LoginModeSettings
-                    ReDim Preserve .LoginModeInfo(DeviceCounter)
+                    ReDim Preserve .LoginModeInfo(ModeCounter)
                 End With
-                FillModeData(MyDevice.LoginModeSettings.LoginModeInfo(DeviceCounter) _
+                FillModeData(MyDevice.LoginModeSettings.LoginModeInfo(ModeCounter) _
                     , BWstrAry(I).Split(New Char() {","}) _
                     , BKstrAry(I).Split(New Char() {","}) _
                     , BMstrAry(I).Split(New Char() {","}) _
                     , BFstrAry(I).Split(New Char() {","}))
-                DeviceCounter = DeviceCounter + 1
+                ModeCounter = ModeCounter + 1
             Next I
         Else
             'Mismatch
@@ -744,7 +744,7 @@ Public Class Device
         Dim EIstr As String
         Dim i As Integer
         Dim batchChanged As Boolean
-        Dim dowload As Boolean
+        Dim Downloaded As Boolean
         Dim ModeCounter As Integer
         Dim tcpClient As TcpClient
         Dim NetStream As NetworkStream
@@ -783,7 +783,7 @@ Public Class Device
                     doDownload = True
                 End If
                 If doDownload Then
-                    dowload = True
+                    Downloaded = True
                     CmdResponse = StreamProcess(tcpClient, NetStream, False, "BN?")
                     'Get current batch settings (restored if the download fails)
                     TempBatch = New BatchSettings
@@ -843,14 +843,14 @@ Public Class Device
                         Throw New Exception(responseStr)
                     End If
                 End If
-                If dowload Then
+                If Downloaded Then
                     Call Fire_DeviceProcessing(Core.Parent, Core.Name, "Batch information downloaded.", EventTypeEnum.ETe_Information, 1)
                 End If
                 System.Windows.Forms.Application.DoEvents()
             End If
 
             With DownloadSettings.AdminSettings
-                dowload = False
+                Downloaded = False
                 For AdminCounter As Integer = 0 To .AdminInfo.Length - 1
                     doDownload = False
                     If DownloadType = CfgMan.DownloadTypeEnum.DTe_Pending Then
@@ -873,7 +873,7 @@ Public Class Device
                         End If
                     End If
                     If doDownload Then
-                        dowload = True
+                        Downloaded = True
                         'Get current batch settings (used to determine if userID is used in all other commands)
                         If MyBatch Is Nothing Then
                             CmdResponse = StreamProcess(tcpClient, NetStream, False, "BN?")
@@ -913,7 +913,7 @@ Public Class Device
             'Cleanup
             MyBatch = Nothing
 
-            If dowload Then
+            If Downloaded Then
                 Call Fire_DeviceProcessing(Core.Parent, Core.Name _
                     , "Admin information downloaded.", EventTypeEnum.ETe_Information, 25)
             End If
@@ -921,7 +921,7 @@ Public Class Device
             If Not DownloadSettings.SamplingData Then
                 'Write and check BW, BK, BM, and BF commands
                 With DownloadSettings.LoginModeSettings
-                    dowload = False
+                    Downloaded = False
                     For ModeCounter = 0 To .LoginModeInfo.Length - 1
                         doDownload = False
                         If DownloadType = CfgMan.DownloadTypeEnum.DTe_Pending Then
@@ -932,7 +932,7 @@ Public Class Device
                             doDownload = True
                         End If
                         If doDownload Then
-                            dowload = True
+                            Downloaded = True
                             ' BWstr
                             BWstr = "BW "
                             BWstr = BWstr & .LoginModeInfo(ModeCounter).LoginMode & ","
@@ -985,14 +985,14 @@ Public Class Device
                         End If
                     Next
                 End With
-                If dowload Then
+                If Downloaded Then
                     Call Fire_DeviceProcessing(Core.Parent, Core.Name _
                         , "Login mode information downloaded.", EventTypeEnum.ETe_Information, 25)
                 End If
             End If
 
             With DownloadSettings.UserSettings
-                dowload = False
+                Downloaded = False
                 For I = 0 To .UserInfo.Length - 1
                     doDownload = False
                     If DownloadType = CfgMan.DownloadTypeEnum.DTe_Pending Then
@@ -1003,7 +1003,7 @@ Public Class Device
                         doDownload = True
                     End If
                     If doDownload Then
-                        dowload = True
+                        Downloaded = True
                         'Get current batch settings (used to determine if userID is used in all other commands)
                         If MyBatch Is Nothing Then
                             CmdResponse = StreamProcess(tcpClient, NetStream, False, "BN?")
@@ -1044,7 +1044,7 @@ Public Class Device
                     End If
                 Next
             End With
-            If dowload Then
+            If Downloaded Then
                 Call Fire_DeviceProcessing(Core.Parent, Core.Name _
                     , "User information downloaded.", EventTypeEnum.ETe_Information, 24)
             End If

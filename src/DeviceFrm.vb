@@ -318,7 +318,7 @@ Public Class DeviceFrm
     '*******************************************************************************************************
     Private Sub DeviceFrm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Dim Temp As String
+        Dim AdminPassword As String
         Dim bytes() As Byte
         Dim i As Integer
 
@@ -375,9 +375,9 @@ Public Class DeviceFrm
 
                     If MyAdminSettings.AdminInfo(i).Password IsNot Nothing Then
                         bytes = System.Convert.FromBase64String(MyAdminSettings.AdminInfo(i).Password)
-                        Temp = System.Text.Encoding.UTF8.GetString(bytes)
+                        AdminPassword = System.Text.Encoding.UTF8.GetString(bytes)
                     End If
-                    Password.Text = Temp
+                    Password.Text = AdminPassword
 
                 End If
 
@@ -472,7 +472,7 @@ Public Class DeviceFrm
 
             Application.DoEvents()
 
-            Core_Device.ConnectivyTest()
+            Core_Device.ConnectivityTest()
 
         Catch ex As Exception
 
@@ -530,15 +530,15 @@ Public Class DeviceFrm
     '*******************************************************************************************************
     Private Function ValidIP() As Boolean
 
-        Dim Temp As String
-        Dim Holder() As String
+        Dim IP As String
+        Dim IPNumbers() As String
         Dim i As Int16
         Dim Pattern As String
 
         'Gets and trims the IPAddress
-        Temp = DevIP_Text.Text.Trim
+        IP = DevIP_Text.Text.Trim
 
-        If Temp = "" Then
+        If IP = "" Then
 
             MsgBox("Please enter an IP address.")
             DevIP_Text.Focus()
@@ -550,9 +550,9 @@ Public Class DeviceFrm
             Pattern = "^(\d{1,3}\.){3}\d{1,3}$"
 
             'Verifies the pattern
-            If Not Regex.Match(Temp, Pattern).Success Or _
-                 Not IsNumeric(Temp.Substring(0, 1)) Or _
-                 Not IsNumeric(Temp.Substring(Temp.Length - 1)) Then
+            If Not Regex.Match(IP, Pattern).Success Or _
+                 Not IsNumeric(IP.Substring(0, 1)) Or _
+                 Not IsNumeric(IP.Substring(IP.Length - 1)) Then
 
                 MsgBox("IP address must be in this format: xxx.xxx.xxx.xxx")
                 DevIP_Text.Focus()
@@ -561,7 +561,7 @@ Public Class DeviceFrm
             End If
 
             'Checks to see if the IP ADDRESS is the default
-            If Temp = DummyIP_Const Then
+            If IP = DummyIP_Const Then
 
                 MsgBox("This is an invalid IP address")
                 DevIP_Text.Focus()
@@ -570,12 +570,12 @@ Public Class DeviceFrm
             End If
 
             'Parses the IP address
-            Holder = Temp.Split("."c)
+            IPNumbers = IP.Split("."c)
 
             'Verifies the numbers on the ip address are within the correct range
             For i = 0 To 3
 
-                If CInt(Holder(i)) > 255 Then
+                If CInt(IPNumbers(i)) > 255 Then
 
                     If i < 3 Then
 
@@ -592,7 +592,7 @@ Public Class DeviceFrm
                     End If
 
                     'Verifies the first and last numbers are not below 1 (a 0 between them is ordinary)
-                ElseIf CInt(Holder(i)) < 1 And (i = 0 Or i = 3) Then
+                ElseIf CInt(IPNumbers(i)) < 1 And (i = 0 Or i = 3) Then
 
                     MsgBox("IP address numbers must be greater than 1.")
                     DevIP_Text.Focus()

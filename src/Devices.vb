@@ -197,12 +197,12 @@ Public Class Devices
     ''' parent.
     ''' </summary>
     Public Overloads Sub Dispose() Implements IDisposable.Dispose
-        Dim Delme As DictionaryEntry
-        Dim DelDev As Device
+        Dim Entry As DictionaryEntry
+        Dim MyDev As Device
 
-        For Each Delme In Dictionary
-            DelDev = CType(Delme.Value, Device)
-            DelDev.Dispose()
+        For Each Entry In Dictionary
+            MyDev = CType(Entry.Value, Device)
+            MyDev.Dispose()
         Next
 
         Dictionary.Clear()
@@ -225,7 +225,7 @@ Public Class Devices
         Dim MyDevID As Integer
         Dim NewDevice As Device
 
-        Dim A As Area
+        Dim MyArea As Area
         Dim MyAreaID As Integer
 
         Try
@@ -233,14 +233,14 @@ Public Class Devices
             Cmd = CfgMgr.CreateCmd
 
             If TypeOf Core.Parent Is Area Then
-                A = CType(Core.Parent, Area)
-                MyAreaID = CInt(A.ID)
+                MyArea = CType(Core.Parent, Area)
+                MyAreaID = CInt(MyArea.ID)
             End If
 
             ' Port and area ID are joined into the SQL as numbers. Name and IP bind to the ? marks
             ' by position, because OleDb ignores the @ names. Nothing is stored as an empty
             ' string.
-            If A Is Nothing Then
+            If MyArea Is Nothing Then
                 sqlString = "INSERT into Device (Device_Name,IP_Address, Port) VALUES (? , ?, " & CStr(Port) & ")"
             Else
                 sqlString = "INSERT into Device (Device_Name,IP_Address, Port, Area_ID) VALUES (? , ?, " & CStr(Port) & ", " & CStr(MyAreaID) & ")"

@@ -31,7 +31,7 @@ Public Class LoginModeEditFrm
 
 #Region "Control events"
 
-    Private Sub LoginModeEdit_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub LoginModeEditFrm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' Both pictures sit at the same spot, so exactly one is shown: PictureBox2 for an area
             ' node, PictureBox1 for anything else.

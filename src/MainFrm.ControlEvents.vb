@@ -69,18 +69,18 @@ Partial Public Class MainFrm
 
     Private Sub Main_Tree_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Main_Tree.MouseDown
         Try
-            Dim Test As TreeNode
+            Dim ClickedNode As TreeNode
 
             HideMenus()
-            Test = Main_Tree.GetNodeAt(e.X, e.Y)
+            ClickedNode = Main_Tree.GetNodeAt(e.X, e.Y)
             ' The node menu appears only when someone is signed in and the click lands on a node.
             ' Clicking empty space only hides the menus.
-            If Not Test Is Nothing And Not CfgMgr.CurrentUser Is Nothing Then
-                Core.SelectedNode = Test
+            If Not ClickedNode Is Nothing And Not CfgMgr.CurrentUser Is Nothing Then
+                Core.SelectedNode = ClickedNode
                 ' In a TreeView a mouse click does not select a node by itself. Setting
                 ' SelectedNode raises AfterSelect, which refreshes the panels before the context
                 ' menu is built for the clicked node.
-                Main_Tree.SelectedNode = Test
+                Main_Tree.SelectedNode = ClickedNode
                 ShowNodeMenu()
             End If
         Catch ex As System.Exception
@@ -132,11 +132,11 @@ Partial Public Class MainFrm
 
     Private Sub AppUser_List_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles AppUser_List.MouseDown
         Try
-            Dim Test As ListViewItem
+            Dim ClickedItem As ListViewItem
 
             HideMenus()
-            Test = AppUser_List.GetItemAt(e.X, e.Y)
-            If Not Test Is Nothing Then
+            ClickedItem = AppUser_List.GetItemAt(e.X, e.Y)
+            If Not ClickedItem Is Nothing Then
                 AddUser_Cxt.Visible = True
                 EditUser_Cxt.Visible = True
                 RemUser_Cxt.Visible = True
@@ -352,7 +352,7 @@ Partial Public Class MainFrm
     ''' Progress events from both the configuration manager and the current device are written into
     ''' the message list.
     ''' </summary>
-    Private Sub ProgressBar_change(ByVal Parent As Object, ByVal DeviceName As String, ByVal Message As String, ByVal EventType As CfgMan.EventTypeEnum, ByVal StepSize As Double) Handles Core_CfgMan.DeviceProcessing, CurrentDevice.DeviceProcessing
+    Private Sub Core_CfgMan_DeviceProcessing(ByVal Parent As Object, ByVal DeviceName As String, ByVal Message As String, ByVal EventType As CfgMan.EventTypeEnum, ByVal StepSize As Double) Handles Core_CfgMan.DeviceProcessing, CurrentDevice.DeviceProcessing
         Try
             WriteEvent(Parent, DeviceName, Message, EventType, True, "", "")
         Catch ex As System.Exception
@@ -399,12 +399,12 @@ Partial Public Class MainFrm
                         MyNode.Text = MyDevice.Name
                         MyNode.ImageIndex = DeviceImageIndex_Const
                         MyNode.SelectedImageIndex = DeviceImageIndex_Const
-                        Dim X As TreeNode = FetchNode(DevicesTag_Const)
-                        X.Nodes.Add(MyNode)
+                        Dim DevicesNode As TreeNode = FetchNode(DevicesTag_Const)
+                        DevicesNode.Nodes.Add(MyNode)
                         ' Selecting the new node raises AfterSelect, so its panels are shown right
                         ' away.
                         Main_Tree.SelectedNode = MyNode
-                        X.Expand()
+                        DevicesNode.Expand()
                     End If
                 Case NodeTypeEnum.NTe_AreaDevice
                     MyArea = CfgMgr.Areas(CStr(Core.SelectedNode.Tag))

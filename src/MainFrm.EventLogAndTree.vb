@@ -318,7 +318,7 @@ Partial Public Class MainFrm
         ' elsewhere.
         Device_ToolTip.Active = False
         Dim tnode As TreeNode
-        Dim SampleDevice As Device
+        Dim StandaloneDevice As Device
         Dim AnArea As Area
         Dim Devices As Devices
         Dim Areas As Areas
@@ -358,12 +358,12 @@ Partial Public Class MainFrm
         ' Display the standalone devices
         Dim DeviceItem As DictionaryEntry
         For Each DeviceItem In Devices
-            SampleDevice = Devices(CStr(DeviceItem.Key))
+            StandaloneDevice = Devices(CStr(DeviceItem.Key))
             ' Add the devices
             tnode = New TreeNode
             With tnode
-                .Tag = SampleDevice.Key
-                .Text = SampleDevice.Name
+                .Tag = StandaloneDevice.Key
+                .Text = StandaloneDevice.Name
                 .ImageIndex = DeviceImageIndex_Const
                 .SelectedImageIndex = DeviceImageIndex_Const
             End With
@@ -394,10 +394,10 @@ Partial Public Class MainFrm
             ' Core.SelectedNode holds the current area node only while its devices are added, and
             ' is cleared after each area.
             Core.SelectedNode = Main_Tree.Nodes(Idx)
-            Dim DeviceItemAgain As DictionaryEntry
-            For Each DeviceItemAgain In AnArea.Devices
+            Dim AreaDeviceItem As DictionaryEntry
+            For Each AreaDeviceItem In AnArea.Devices
                 Dim myDevice As Device
-                myDevice = AnArea.Devices(CStr(DeviceItemAgain.Key))
+                myDevice = AnArea.Devices(CStr(AreaDeviceItem.Key))
                 Dim DevNode As TreeNode
                 ' Add the device
                 DevNode = New TreeNode

@@ -137,15 +137,15 @@ Partial Public Class MainFrm
             Dim SQLCmd As String = "SELECT UserName, [Password] FROM [User] WHERE Device_ID IS NULL AND Area_ID IS NULL"
             OledbCmd = Core_CfgMan.CreateCmd()
             OledbCmd.CommandText = SQLCmd
-            Dim Thing As OleDb.OleDbDataReader = OledbCmd.ExecuteReader
+            Dim UserReader As OleDb.OleDbDataReader = OledbCmd.ExecuteReader
 
-            If Thing.HasRows = True Then
-                Do While Thing.Read
-                    If Not IsDBNull(Thing.Item(0)) Then
+            If UserReader.HasRows = True Then
+                Do While UserReader.Read
+                    If Not IsDBNull(UserReader.Item(0)) Then
                         ListItem = New ListViewItem
-                        ListItem.Text = CType(Thing.Item(0), String)
-                        If Not IsDBNull(Thing.Item(1)) Then
-                            ListItem.Tag = Thing.Item(1)
+                        ListItem.Text = CType(UserReader.Item(0), String)
+                        If Not IsDBNull(UserReader.Item(1)) Then
+                            ListItem.Tag = UserReader.Item(1)
                         Else
                             ListItem.Tag = ""
                         End If
@@ -156,7 +156,7 @@ Partial Public Class MainFrm
 
             End If
 
-            Thing.Close()
+            UserReader.Close()
 
         Catch ex As Exception
             MsgBox(ex.Message)

@@ -353,46 +353,46 @@ Partial Public Class MainFrm
     ''' </summary>
     Private Sub Download_Main_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Download_Main.Click
         Dim AreaNode As TreeNode
-        Dim IndNode As TreeNode
+        Dim DeviceNode As TreeNode
         Dim AdminFlag As Boolean
-        Dim Option_Item As DownloadTypeEnum
+        Dim DownloadType As DownloadTypeEnum
         Dim SelectArea As Area = Nothing
         Dim SelectDevice As Device = Nothing
         Dim DevColl As Devices
         Dim DownloadTypeFrm As DownloadTypeFrm = Nothing
         Dim ProgressForm As ProgressFrm = Nothing
-        Dim TempNodeType As NodeTypeEnum
+        Dim NodeType As NodeTypeEnum
 
         Try
             Me.Cursor = Cursors.WaitCursor
             If Core.SelectedNode IsNot Nothing Then
-                TempNodeType = GetNodeType(Nothing)
-                DownloadTypeFrm = New DownloadTypeFrm(TempNodeType)
+                NodeType = GetNodeType(Nothing)
+                DownloadTypeFrm = New DownloadTypeFrm(NodeType)
                 DownloadTypeFrm.ShowDialog(Me)
                 If DownloadTypeFrm.DialogResult = DialogResult.OK Then
                     ' Leaving "all" unchecked sends only the pending settings.
-                    If Not DownloadTypeFrm.AllChecked Then Option_Item = DownloadTypeEnum.DTe_Pending Else Option_Item = DownloadTypeEnum.DTe_All
+                    If Not DownloadTypeFrm.AllChecked Then DownloadType = DownloadTypeEnum.DTe_Pending Else DownloadType = DownloadTypeEnum.DTe_All
                     AdminFlag = DownloadTypeFrm.AdminChecked
 
-                    Select Case TempNodeType
+                    Select Case NodeType
                         Case NodeTypeEnum.NTe_Area
                             SelectArea = CfgMgr.Areas(CStr(Core.SelectedNode.Tag))
-                            ProgressForm = New ProgressFrm(SelectArea, ActionTypeEnum.ATe_Download, Option_Item, AdminFlag, "", "", "", "")
+                            ProgressForm = New ProgressFrm(SelectArea, ActionTypeEnum.ATe_Download, DownloadType, AdminFlag, "", "", "", "")
                             ProgressForm.ShowDialog(Me)
                             ' After an area download, each device node is recoloured: black if
                             ' DeviceCheckEqual reports it matches, DeviceDifferent_Const
                             ' otherwise. Every child Tag is expected to be a device key of this
                             ' area.
-                            For Each IndNode In Core.SelectedNode.Nodes
-                                SelectDevice = SelectArea.Devices(CStr(IndNode.Tag))
-                                If DeviceCheckEqual(SelectArea, SelectDevice) Then IndNode.ForeColor = Drawing.Color.Black Else IndNode.ForeColor = Drawing.Color.FromName(DeviceDifferent_Const)
+                            For Each DeviceNode In Core.SelectedNode.Nodes
+                                SelectDevice = SelectArea.Devices(CStr(DeviceNode.Tag))
+                                If DeviceCheckEqual(SelectArea, SelectDevice) Then DeviceNode.ForeColor = Drawing.Color.Black Else DeviceNode.ForeColor = Drawing.Color.FromName(DeviceDifferent_Const)
                             Next
                         Case NodeTypeEnum.NTe_AreaDevice
                             AreaNode = Core.SelectedNode.Parent
                             SelectArea = CfgMgr.Areas(CStr(AreaNode.Tag))
                             DevColl = SelectArea.Devices
                             SelectDevice = DevColl(CStr(Core.SelectedNode.Tag))
-                            ProgressForm = New ProgressFrm(SelectDevice, ActionTypeEnum.ATe_Download, Option_Item, AdminFlag, "", "", "", "")
+                            ProgressForm = New ProgressFrm(SelectDevice, ActionTypeEnum.ATe_Download, DownloadType, AdminFlag, "", "", "", "")
                             ProgressForm.ShowDialog(Me)
                             If DeviceCheckEqual(SelectArea, SelectDevice) Then Core.SelectedNode.ForeColor = Drawing.Color.Black Else Core.SelectedNode.ForeColor = Drawing.Color.FromName(DeviceDifferent_Const)
                         ' Standalone devices are not recoloured, since they have no area to
@@ -400,7 +400,7 @@ Partial Public Class MainFrm
                         Case NodeTypeEnum.NTe_StandaloneDevice
                             DevColl = CfgMgr.Devices
                             SelectDevice = DevColl(CStr(Core.SelectedNode.Tag))
-                            ProgressForm = New ProgressFrm(SelectDevice, ActionTypeEnum.ATe_Download, Option_Item, AdminFlag, "", "", "", "")
+                            ProgressForm = New ProgressFrm(SelectDevice, ActionTypeEnum.ATe_Download, DownloadType, AdminFlag, "", "", "", "")
                             ProgressForm.ShowDialog(Me)
                     End Select
                     ' The detail lists are cleared after a download, so an upload is needed to

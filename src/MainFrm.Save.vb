@@ -11,7 +11,7 @@ Partial Public Class MainFrm
     ''' callers treat Nothing as "do not save".
     ''' </summary>
     Private Function SaveAreaDictionary(ByVal MyArea As Area) As Area
-        Dim AdminLoop As Integer
+        Dim MasterLoop As Integer
         Dim NewItem As ListViewItem
         Dim TempAdminSettings() As AdminData
         Dim TempModeSettings() As ModeData
@@ -39,15 +39,15 @@ Partial Public Class MainFrm
                 ReDim TempAdminSettings(NumAdmins_Const - 1)
                 ' Entries are matched to list rows by registration number, not by row position. A
                 ' master entry with no matching row leaves its slot at the default value.
-                For AdminLoop = 0 To .AdminInfo.Length - 1
+                For MasterLoop = 0 To .AdminInfo.Length - 1
                     For Each NewItem In Admin_List.Items
                         ' CDbl throws on a row whose first column is not numeric, and the whole
                         ' save then fails.
-                        If .AdminInfo(AdminLoop).RegistrationNumber = CDbl(NewItem.Text) Then
-                            TempAdminSettings(AdminLoop) = GetAdminScreen(NewItem)
+                        If .AdminInfo(MasterLoop).RegistrationNumber = CDbl(NewItem.Text) Then
+                            TempAdminSettings(MasterLoop) = GetAdminScreen(NewItem)
                             ' The list rows carry no ID, so the ID is copied from the existing
                             ' master entry.
-                            TempAdminSettings(AdminLoop).ID = .AdminInfo(AdminLoop).ID
+                            TempAdminSettings(MasterLoop).ID = .AdminInfo(MasterLoop).ID
                             Exit For
                         End If
                     Next
@@ -56,11 +56,11 @@ Partial Public Class MainFrm
             End With
             With MyArea.MasterDevice.UserSettings
                 ReDim TempUserSettings(NumUsers_Const - 1)
-                For AdminLoop = 0 To .UserInfo.Length - 1
+                For MasterLoop = 0 To .UserInfo.Length - 1
                     For Each NewItem In User_List.Items
-                        If .UserInfo(AdminLoop).RegistrationNumber = CDbl(NewItem.Text) Then
-                            TempUserSettings(AdminLoop) = GetUserScreen(NewItem)
-                            TempUserSettings(AdminLoop).ID = .UserInfo(AdminLoop).ID
+                        If .UserInfo(MasterLoop).RegistrationNumber = CDbl(NewItem.Text) Then
+                            TempUserSettings(MasterLoop) = GetUserScreen(NewItem)
+                            TempUserSettings(MasterLoop).ID = .UserInfo(MasterLoop).ID
                             Exit For
                         End If
                     Next
@@ -70,11 +70,11 @@ Partial Public Class MainFrm
 
             With MyArea.MasterDevice.LoginModeSettings
                 ReDim TempModeSettings(NumLoginModes_Const - 1)
-                For AdminLoop = 0 To .LoginModeInfo.Length - 1
+                For MasterLoop = 0 To .LoginModeInfo.Length - 1
                     For Each NewItem In Login_List.Items
-                        If .LoginModeInfo(AdminLoop).LoginMode = CInt(NewItem.Text) Then
-                            TempModeSettings(AdminLoop) = GetLoginModeScreen(NewItem)
-                            TempModeSettings(AdminLoop).ID = .LoginModeInfo(AdminLoop).ID
+                        If .LoginModeInfo(MasterLoop).LoginMode = CInt(NewItem.Text) Then
+                            TempModeSettings(MasterLoop) = GetLoginModeScreen(NewItem)
+                            TempModeSettings(MasterLoop).ID = .LoginModeInfo(MasterLoop).ID
                             Exit For
                         End If
                     Next
@@ -188,7 +188,7 @@ Partial Public Class MainFrm
     ''' PendingDownload are never compared, so a difference in them alone does not mark a device.
     ''' </summary>
     Private Function DeviceCheckEqual(ByVal MyArea As Area, ByVal MyDevice As Device) As Boolean
-        Dim AdminLoop As Integer
+        Dim MasterLoop As Integer
         Dim DevLoop As Integer
 
         With MyArea.MasterDevice.BatchSettings
@@ -205,25 +205,25 @@ Partial Public Class MainFrm
         ' Entries are paired by registration number. An entry present on only one side is not
         ' compared, so it never makes the device differ.
         With MyArea.MasterDevice.AdminSettings
-            For AdminLoop = 0 To .AdminInfo.Length - 1
+            For MasterLoop = 0 To .AdminInfo.Length - 1
                 For DevLoop = 0 To MyDevice.AdminSettings.AdminInfo.Length - 1
-                    If .AdminInfo(AdminLoop).RegistrationNumber _
+                    If .AdminInfo(MasterLoop).RegistrationNumber _
                     = MyDevice.AdminSettings.AdminInfo(DevLoop).RegistrationNumber And Not _
-                    .AdminInfo(AdminLoop).RegistrationNumber = 1 Then
-                        If .AdminInfo(AdminLoop).LoginMethod = MyDevice.AdminSettings.AdminInfo(DevLoop).LoginMethod Then
+                    .AdminInfo(MasterLoop).RegistrationNumber = 1 Then
+                        If .AdminInfo(MasterLoop).LoginMethod = MyDevice.AdminSettings.AdminInfo(DevLoop).LoginMethod Then
                             ' When both sides have the login method Off, name, expiry and reset
                             ' flag are not compared.
-                            If .AdminInfo(AdminLoop).LoginMethod <> LoginMethodEnum.LMe_Off Then
-                                If .AdminInfo(AdminLoop).UserName <> MyDevice.AdminSettings.AdminInfo(DevLoop).UserName Or _
-                                        .AdminInfo(AdminLoop).PasswordExpire <> MyDevice.AdminSettings.AdminInfo(DevLoop).PasswordExpire Or _
-                                        .AdminInfo(AdminLoop).ResetPassword <> MyDevice.AdminSettings.AdminInfo(DevLoop).ResetPassword Then
+                            If .AdminInfo(MasterLoop).LoginMethod <> LoginMethodEnum.LMe_Off Then
+                                If .AdminInfo(MasterLoop).UserName <> MyDevice.AdminSettings.AdminInfo(DevLoop).UserName Or _
+                                        .AdminInfo(MasterLoop).PasswordExpire <> MyDevice.AdminSettings.AdminInfo(DevLoop).PasswordExpire Or _
+                                        .AdminInfo(MasterLoop).ResetPassword <> MyDevice.AdminSettings.AdminInfo(DevLoop).ResetPassword Then
                                     Return False
                                 End If
                             End If
                             ' The batch check above already proved both UserIDUse values equal.
                             ' Using the device's value therefore gives the same result as using
                             ' the master's.
-                            If MyDevice.BatchSettings.UserIDUse = UseNotEnum.UNe_Use AndAlso .AdminInfo(AdminLoop).UserID <> MyDevice.AdminSettings.AdminInfo(DevLoop).UserID Then
+                            If MyDevice.BatchSettings.UserIDUse = UseNotEnum.UNe_Use AndAlso .AdminInfo(MasterLoop).UserID <> MyDevice.AdminSettings.AdminInfo(DevLoop).UserID Then
                                 Return False
                             End If
                         Else
@@ -235,22 +235,22 @@ Partial Public Class MainFrm
         End With
 
         With MyArea.MasterDevice.UserSettings
-            For AdminLoop = 0 To .UserInfo.Length - 1
+            For MasterLoop = 0 To .UserInfo.Length - 1
                 For DevLoop = 0 To MyDevice.UserSettings.UserInfo.Length - 1
-                    If .UserInfo(AdminLoop).RegistrationNumber = MyDevice.UserSettings.UserInfo(DevLoop).RegistrationNumber Then
-                        If .UserInfo(AdminLoop).LoginMethod = MyDevice.UserSettings.UserInfo(DevLoop).LoginMethod Then
+                    If .UserInfo(MasterLoop).RegistrationNumber = MyDevice.UserSettings.UserInfo(DevLoop).RegistrationNumber Then
+                        If .UserInfo(MasterLoop).LoginMethod = MyDevice.UserSettings.UserInfo(DevLoop).LoginMethod Then
                             ' The same Off rule applies as for admins. Login mode and calibration
                             ' are only compared for users whose login method is not Off.
-                            If .UserInfo(AdminLoop).LoginMethod <> LoginMethodEnum.LMe_Off Then
-                                If .UserInfo(AdminLoop).UserName <> MyDevice.UserSettings.UserInfo(DevLoop).UserName Or _
-                                        .UserInfo(AdminLoop).PasswordExpire <> MyDevice.UserSettings.UserInfo(DevLoop).PasswordExpire Or _
-                                        .UserInfo(AdminLoop).LoginMode <> MyDevice.UserSettings.UserInfo(DevLoop).LoginMode Or _
-                                        .UserInfo(AdminLoop).ResetPassword <> MyDevice.UserSettings.UserInfo(DevLoop).ResetPassword Or _
-                                        .UserInfo(AdminLoop).CalibrationSetting <> MyDevice.UserSettings.UserInfo(DevLoop).CalibrationSetting Then
+                            If .UserInfo(MasterLoop).LoginMethod <> LoginMethodEnum.LMe_Off Then
+                                If .UserInfo(MasterLoop).UserName <> MyDevice.UserSettings.UserInfo(DevLoop).UserName Or _
+                                        .UserInfo(MasterLoop).PasswordExpire <> MyDevice.UserSettings.UserInfo(DevLoop).PasswordExpire Or _
+                                        .UserInfo(MasterLoop).LoginMode <> MyDevice.UserSettings.UserInfo(DevLoop).LoginMode Or _
+                                        .UserInfo(MasterLoop).ResetPassword <> MyDevice.UserSettings.UserInfo(DevLoop).ResetPassword Or _
+                                        .UserInfo(MasterLoop).CalibrationSetting <> MyDevice.UserSettings.UserInfo(DevLoop).CalibrationSetting Then
                                     Return False
                                 End If
                             End If
-                            If MyDevice.BatchSettings.UserIDUse = UseNotEnum.UNe_Use AndAlso .UserInfo(AdminLoop).UserID <> MyDevice.UserSettings.UserInfo(DevLoop).UserID Then
+                            If MyDevice.BatchSettings.UserIDUse = UseNotEnum.UNe_Use AndAlso .UserInfo(MasterLoop).UserID <> MyDevice.UserSettings.UserInfo(DevLoop).UserID Then
                                 Return False
                             End If
                         Else
@@ -262,27 +262,27 @@ Partial Public Class MainFrm
         End With
 
         With MyArea.MasterDevice.LoginModeSettings
-            For AdminLoop = 0 To .LoginModeInfo.Length - 1
+            For MasterLoop = 0 To .LoginModeInfo.Length - 1
                 For DevLoop = 0 To MyDevice.LoginModeSettings.LoginModeInfo.Length - 1
                     ' All sixteen lock and authority fields are compared, but only for login modes
                     ' whose numbers exist on both sides.
-                    If .LoginModeInfo(AdminLoop).LoginMode = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).LoginMode Then
-                        If Not .LoginModeInfo(AdminLoop).UserKey = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).UserKey Or _
-                        Not .LoginModeInfo(AdminLoop).StopKey = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).StopKey Or _
-                        Not .LoginModeInfo(AdminLoop).StartKey = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).StartKey Or _
-                        Not .LoginModeInfo(AdminLoop).Snapshot = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).Snapshot Or _
-                        Not .LoginModeInfo(AdminLoop).SignAuthority = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).SignAuthority Or _
-                        Not .LoginModeInfo(AdminLoop).SaveData = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).SaveData Or _
-                        Not .LoginModeInfo(AdminLoop).Other = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).Other Or _
-                        Not .LoginModeInfo(AdminLoop).Message = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).Message Or _
-                        Not .LoginModeInfo(AdminLoop).MenuKey = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).MenuKey Or _
-                        Not .LoginModeInfo(AdminLoop).MediaEject = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).MediaEject Or _
-                        Not .LoginModeInfo(AdminLoop).Math = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).Math Or _
-                        Not .LoginModeInfo(AdminLoop).LoadData = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).LoadData Or _
-                        Not .LoginModeInfo(AdminLoop).EnterKey = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).EnterKey Or _
-                        Not .LoginModeInfo(AdminLoop).Email = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).Email Or _
-                        Not .LoginModeInfo(AdminLoop).Batch = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).Batch Or _
-                        Not .LoginModeInfo(AdminLoop).AlarmAck = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).AlarmAck Then
+                    If .LoginModeInfo(MasterLoop).LoginMode = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).LoginMode Then
+                        If Not .LoginModeInfo(MasterLoop).UserKey = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).UserKey Or _
+                        Not .LoginModeInfo(MasterLoop).StopKey = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).StopKey Or _
+                        Not .LoginModeInfo(MasterLoop).StartKey = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).StartKey Or _
+                        Not .LoginModeInfo(MasterLoop).Snapshot = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).Snapshot Or _
+                        Not .LoginModeInfo(MasterLoop).SignAuthority = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).SignAuthority Or _
+                        Not .LoginModeInfo(MasterLoop).SaveData = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).SaveData Or _
+                        Not .LoginModeInfo(MasterLoop).Other = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).Other Or _
+                        Not .LoginModeInfo(MasterLoop).Message = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).Message Or _
+                        Not .LoginModeInfo(MasterLoop).MenuKey = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).MenuKey Or _
+                        Not .LoginModeInfo(MasterLoop).MediaEject = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).MediaEject Or _
+                        Not .LoginModeInfo(MasterLoop).Math = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).Math Or _
+                        Not .LoginModeInfo(MasterLoop).LoadData = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).LoadData Or _
+                        Not .LoginModeInfo(MasterLoop).EnterKey = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).EnterKey Or _
+                        Not .LoginModeInfo(MasterLoop).Email = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).Email Or _
+                        Not .LoginModeInfo(MasterLoop).Batch = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).Batch Or _
+                        Not .LoginModeInfo(MasterLoop).AlarmAck = MyDevice.LoginModeSettings.LoginModeInfo(DevLoop).AlarmAck Then
                             Return False
                         End If
                     End If
@@ -367,34 +367,34 @@ Partial Public Class MainFrm
 #End Region
 #Region " Change Password "
     ''' <summary>
-    ''' Opens the password dialog for the selected area or device. Other node types leave MyType as
+    ''' Opens the password dialog for the selected area or device. Other node types leave Target as
     ''' Nothing, and no dialog is shown.
     ''' </summary>
     Private Sub ChangePassword()
         Dim tempArea As Area
         Dim PasswordFrm As ChangePasswordFrm
-        ' Declared as Object because it holds either an Area or a Device. MyType.Name below is
+        ' Declared as Object because it holds either an Area or a Device. Target.Name below is
         ' resolved at run time.
-        Dim MyType As Object
+        Dim Target As Object
         Try
             Select Case GetNodeType(Nothing)
                 Case NodeTypeEnum.NTe_Area
-                    MyType = MainMod.CfgMgr.Areas.Item(CStr(Main_Tree.SelectedNode.Tag))
+                    Target = MainMod.CfgMgr.Areas.Item(CStr(Main_Tree.SelectedNode.Tag))
                 Case NodeTypeEnum.NTe_StandaloneDevice
-                    MyType = MainMod.CfgMgr.Devices.Item(CStr(Main_Tree.SelectedNode.Tag))
+                    Target = MainMod.CfgMgr.Devices.Item(CStr(Main_Tree.SelectedNode.Tag))
                 Case NodeTypeEnum.NTe_AreaDevice
                     ' tempArea is set only for devices inside an area. For area and standalone
                     ' nodes it stays Nothing when passed to WriteEvent.
                     tempArea = MainMod.CfgMgr.Areas.Item(CStr(Main_Tree.SelectedNode.Parent.Tag))
-                    MyType = tempArea.Devices.Item(CStr(Main_Tree.SelectedNode.Tag))
+                    Target = tempArea.Devices.Item(CStr(Main_Tree.SelectedNode.Tag))
             End Select
-            If Not MyType Is Nothing Then
-                PasswordFrm = New ChangePasswordFrm(MyType)
+            If Not Target Is Nothing Then
+                PasswordFrm = New ChangePasswordFrm(Target)
                 PasswordFrm.ShowDialog(Me)
             End If
         Catch ex As Exception
-            If TypeOf MyType Is Device Then
-                WriteEvent(tempArea, MyType.Name, ex.Message, EventTypeEnum.ETe_Error, True, "", "")
+            If TypeOf Target Is Device Then
+                WriteEvent(tempArea, Target.Name, ex.Message, EventTypeEnum.ETe_Error, True, "", "")
             Else
                 WriteEvent(tempArea, "", ex.Message, EventTypeEnum.ETe_Error, True, "", "")
             End If

@@ -61,16 +61,16 @@ Public Class UploadAreaFrm
         End Try
     End Sub
 
-    Private Sub Upload_Cmd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Continue_Cmd.Click
+    Private Sub Continue_Cmd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Continue_Cmd.Click
         Try
             ' Without a selection the dialog stays open; MultiSelect is off, so item 0 is the
             ' choice.
             If Me.AreaDevice_List.SelectedItems.Count > 0 Then
 
-                Dim SelectedListView As ListViewItem
+                Dim SelectedItem As ListViewItem
 
-                SelectedListView = Me.AreaDevice_List.SelectedItems(0)
-                Core.SelectedDevice = Core.MyArea.Devices(CStr(SelectedListView.Tag))
+                SelectedItem = Me.AreaDevice_List.SelectedItems(0)
+                Core.SelectedDevice = Core.MyArea.Devices(CStr(SelectedItem.Tag))
 
                 ' Cancel closes without OK, leaving SelectedDevice as Nothing.
                 Me.DialogResult = DialogResult.OK

@@ -25,7 +25,7 @@ Public Class User
     End Sub
     Private Sub ConnectDB(ByVal UserName As String, ByVal Password As String)
         Core.IsAdmin = False
-        Dim LoginP As String
+        Dim EncodedPassword As String
         Dim MyComm As OleDb.OleDbCommand
         Dim DR As OleDb.OleDbDataReader
         Try
@@ -37,17 +37,17 @@ Public Class User
             MyComm.CommandType = CommandType.Text
             MyComm.Parameters.AddWithValue("@UserName", UCase(UserName))
             Try
-                LoginP = System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(Password))
+                EncodedPassword = System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(Password))
                 DR = MyComm.ExecuteReader
                 DR.Read()
                 If DR.HasRows = False Then
                     Throw New Exception("Invalid Login.")
                 Else
-                    If DR.Item(1) Is DBNull.Value And Not LoginP = "" Then
+                    If DR.Item(1) Is DBNull.Value And Not EncodedPassword = "" Then
                         Throw New Exception("Invalid Login.")
                     Else
                         If DR.Item(1) IsNot DBNull.Value Then
-                            If Not CType(DR.Item(1), String) = LoginP Then
+                            If Not CType(DR.Item(1), String) = EncodedPassword Then
                                 Throw New Exception("Invalid Login.")
                             End If
                         End If
