@@ -38,8 +38,8 @@ Public Class Areas
     Public Sub Load(ByVal Parent As CfgMan)
         Dim MyDataSet As System.Data.DataSet
         Dim Name As String
-        Dim StartTime As Date
-        Dim EndTime As Date
+        Dim LastDownloadTime As Date
+        Dim LastSaveTime As Date
         Dim TempString As String
         Dim MyDataAdapter As System.Data.OleDb.OleDbDataAdapter
         Try
@@ -57,26 +57,26 @@ Public Class Areas
                     ' so the two cannot be told apart. The string match and Date.Parse both follow
                     ' the current culture's time format.
                     If TempString = InitialDate_Const Then
-                        StartTime = CDate(InitialDate_Const)
+                        LastDownloadTime = CDate(InitialDate_Const)
                     Else
-                        StartTime = Date.Parse(TempString)
+                        LastDownloadTime = Date.Parse(TempString)
                     End If
                 Else
-                    StartTime = CDate(InitialDate_Const)
+                    LastDownloadTime = CDate(InitialDate_Const)
                 End If
                 If Not MyRecord.Item(3) Is DBNull.Value Then
                     TempString = CStr(MyRecord.Item(3))
                     If TempString = InitialDate_Const Then
-                        EndTime = CDate(InitialDate_Const)
+                        LastSaveTime = CDate(InitialDate_Const)
                     Else
-                        EndTime = Date.Parse(TempString)
+                        LastSaveTime = Date.Parse(TempString)
                     End If
                 Else
-                    EndTime = CDate(InitialDate_Const)
+                    LastSaveTime = CDate(InitialDate_Const)
                 End If
                 Dim NewArea As New Area
                 ' Column 0 must hold the area ID; a null there makes CLng throw.
-                Call NewArea.Load(CLng(MyRecord.Item(0)), Name, StartTime, EndTime, Parent)
+                Call NewArea.Load(CLng(MyRecord.Item(0)), Name, LastDownloadTime, LastSaveTime, Parent)
                 Dictionary.Add(NewArea.Key, NewArea)
             Next
         Catch ex As Exception

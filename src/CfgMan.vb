@@ -5,7 +5,7 @@ Imports System.Data.OleDb
 ''' settings database. Area and device keys are built from the two prefixes below.
 ''' </summary>
 Public Class CfgMan : Implements IDisposable
-#Region "Members and Properites"
+#Region "Members and Properties"
     Public Const Device_KeyPrefix As String = "Device_"
     Public Const Area_KeyPrefix As String = "Area_"
 

@@ -25,7 +25,7 @@ Public Class Devices
 
     ''' <summary>
     ''' Sets the parent and adds every matching device row. Columns are read by position: 0 ID, 1
-    ''' name, 2 IP, 3 port, 5 last update, 6 last communication. A key already present makes
+    ''' name, 2 IP, 3 port, 5 last download, 6 last save. A key already present makes
     ''' Dictionary.Add throw.
     ''' </summary>
     Public Sub Load(ByVal Parent As Object)
@@ -34,8 +34,8 @@ Public Class Devices
         Dim MyName As String
         Dim MyIP As String
         Dim MyPort As Long
-        Dim MyLastUpdate As Date
-        Dim MyLastComm As Date
+        Dim MyLastDownload As Date
+        Dim MyLastSave As Date
         Dim TempString As String
         Dim MySettings As System.Data.DataSet
         Dim MyDev As Device
@@ -95,32 +95,32 @@ Public Class Devices
                     ' A stored midnight string and a null column both load as the same 12:00:00 AM
                     ' value.
                     If TempString = InitialDate_Const Then
-                        MyLastUpdate = InitialDate_Const
+                        MyLastDownload = InitialDate_Const
                     Else
-                        MyLastUpdate = Date.Parse(TempString)
+                        MyLastDownload = Date.Parse(TempString)
                     End If
 
                 Else
-                    MyLastUpdate = InitialDate_Const
+                    MyLastDownload = InitialDate_Const
                 End If
 
                 If r(6) IsNot System.DBNull.Value Then
                     TempString = CStr(r(6))
                     If TempString = InitialDate_Const Then
-                        MyLastComm = InitialDate_Const
+                        MyLastSave = InitialDate_Const
                     Else
-                        MyLastComm = Date.Parse(TempString)
+                        MyLastSave = Date.Parse(TempString)
                     End If
 
                 Else
-                    MyLastComm = InitialDate_Const
+                    MyLastSave = InitialDate_Const
                 End If
 
 
                 MySettings = GetSettings(AreaID, CInt(r(0)))
 
                 MyDev = New Device
-                MyDev.Load(CLng(r(0)), MyName, MyIP, MyPort, MyLastUpdate, MyLastComm, MySettings, Parent)
+                MyDev.Load(CLng(r(0)), MyName, MyIP, MyPort, MyLastDownload, MyLastSave, MySettings, Parent)
                 Dictionary.Add(MyDev.Key, MyDev)
 
             Next

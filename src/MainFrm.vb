@@ -2,8 +2,8 @@ Partial Public Class MainFrm
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Holds the form's Core_Struct; it is not set in this constructor, so it stays Nothing until
-    ''' assigned elsewhere.
+    ''' Holds the form's Core_Struct; it is not set in this constructor, so its fields stay Nothing
+    ''' until assigned elsewhere.
     ''' </summary>
     Private Core As Core_Struct                                      'Core class object
 
