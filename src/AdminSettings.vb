@@ -22,7 +22,7 @@ Public Class AdminSettings
 
             With Parent
                 Dim SQL As String
-                Dim DeviceColumn, DeviceValue As String
+                Dim DeviceSQL, DeviceValue As String
                 Dim AreaID As Integer
                 Dim Device_AreaColumn As String
 
@@ -32,7 +32,7 @@ Public Class AdminSettings
                     AreaID = Area_Temp.ID
 
                     If .ID <> DummyValue_Const Then
-                        DeviceColumn = ", Device_ID"
+                        DeviceSQL = ", Device_ID"
                         DeviceValue = ", " & .ID
                     End If
                 Else
@@ -43,9 +43,9 @@ Public Class AdminSettings
                 Dim i As Integer
                 For i = 1 To NumAdmins_Const
                     If Admin1.UserName Is Nothing Or i > 1 Then
-                        SQL = "INSERT into [User] (Registration_Number, " & Device_AreaColumn & DeviceColumn & ", User_Group_ID) VALUES (" & i & ", " & AreaID & DeviceValue & ", " & AdminGroup_Const & ")"
+                        SQL = "INSERT into [User] (Registration_Number, " & Device_AreaColumn & DeviceSQL & ", User_Group_ID) VALUES (" & i & ", " & AreaID & DeviceValue & ", " & AdminGroup_Const & ")"
                     Else
-                        SQL = "INSERT into [User] (Registration_Number, DeviceUserID, UserName, [Password], ResetPassword, PasswordExpire, LoginMethod, " & Device_AreaColumn & DeviceColumn & ", User_Group_ID) VALUES (" & i & ", ?, ?, ?, " & Admin1.ResetPassword & ", " & Admin1.PasswordExpire & ", " & Admin1.LoginMethod & ", " & AreaID & DeviceValue & ", " & AdminGroup_Const & ")"
+                        SQL = "INSERT into [User] (Registration_Number, DeviceUserID, UserName, [Password], ResetPassword, PasswordExpire, LoginMethod, " & Device_AreaColumn & DeviceSQL & ", User_Group_ID) VALUES (" & i & ", ?, ?, ?, " & Admin1.ResetPassword & ", " & Admin1.PasswordExpire & ", " & Admin1.LoginMethod & ", " & AreaID & DeviceValue & ", " & AdminGroup_Const & ")"
                     End If
 
                     If Not Cmd Is Nothing Then Cmd.Dispose()
@@ -59,8 +59,8 @@ Public Class AdminSettings
                     Cmd.ExecuteNonQuery()
                 Next
 
-                If Not DeviceColumn Is Nothing Then DeviceColumn = " AND " & DeviceColumn.Remove(0, 2) & " = " & DeviceValue.Remove(0, 2)
-                SQL = "SELECT * FROM [User] WHERE User_Group_ID = " & AdminGroup_Const & " AND " & Device_AreaColumn & " = " & AreaID & DeviceColumn
+                If Not DeviceSQL Is Nothing Then DeviceSQL = " AND " & DeviceSQL.Remove(0, 2) & " = " & DeviceValue.Remove(0, 2)
+                SQL = "SELECT * FROM [User] WHERE User_Group_ID = " & AdminGroup_Const & " AND " & Device_AreaColumn & " = " & AreaID & DeviceSQL
                 SQL = SQL & " ORDER BY Registration_Number"
 
                 Da = New System.Data.OleDb.OleDbDataAdapter(SQL, CfgMgr.Connection)
